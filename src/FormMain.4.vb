@@ -19,7 +19,7 @@ Imports Microsoft.VisualBasic
 Partial Public Class FormMain
     Inherits System.Windows.Forms.Form
 
-    Private Sub FormMain_Load(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub FormMain_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         Dim wkDate1 As String
         Dim wkDate1A As DateTime
         Dim wkDate2 As String

@@ -19,9 +19,9 @@ Partial Public Class FormMain
         ' Failures creating the folders are ignored; if the folder is missing, Cat.Create below
         ' fails instead.
         Try
-            System.IO.Directory.CreateDirectory(Environment.GetFolderPath(Environment.SpecialFolder.ApplicationData) & "\CalveDor")
+            System.IO.Directory.CreateDirectory(Environment.GetFolderPath(Environment.SpecialFolder.ApplicationData) & "\BelderixPublishing")
             System.IO.Directory.CreateDirectory(Environment.GetFolderPath(Environment.SpecialFolder.ApplicationData) & _
-                                                "\CalveDor\eKuzushiDictionary")
+                                                "\BelderixPublishing\eKuzushiDictionary")
         Catch ex As Exception
 
         End Try

@@ -204,7 +204,7 @@ Partial Public Class FormMain
             Dim strWord As String
             If iData.GetDataPresent(DataFormats.Text) Then
                 strWord = CStr(iData.GetData(DataFormats.Text))
-                TextBoxMojiSearch.SelectedText = CStr(iData.GetData(DataFormats.Text))
+                TextBoxMojiSearch.SelectedText = CStr(iData.GetData(DataFormats.UnicodeText))
             End If
         End If
     End Sub

@@ -110,7 +110,7 @@ Partial Public Class FormMain
             Dim Str As String
             If objData.GetDataPresent(DataFormats.Text) = True Then
                 Str = CType(objData.GetData(DataFormats.Text), String)
-                TextBoxMojiSearch.SelectedText = CType(objData.GetData(DataFormats.Text), String)
+                TextBoxMojiSearch.SelectedText = CType(objData.GetData(DataFormats.UnicodeText), String)
             End If
         End If
 
@@ -177,7 +177,7 @@ Partial Public Class FormMain
             ContextYoureiKensakuMenu.MenuItems(7).Enabled = True
         End If
     End Sub
-    Private Sub FormMain_LocationChanged(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub FormMain_LocationChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.LocationChanged
         ' A minimized window reports both coordinates negative, and that position is not recorded.
         If (Me.Location.X < 0 And Me.Location.Y < 0) Then
         Else

@@ -21,6 +21,35 @@ Partial Public Class FormMain
         Application.Run(New FormMain)
     End Sub
 
+    Public Sub New()
+        MyBase.New()
+
+        'この呼び出しは Windows フォーム デザイナで必要です。
+        InitializeComponent()
+
+        'InitializeComponent() 呼び出しの後で初期化を追加します。
+        APP_TITLE = Me.Text
+        WindowSize_Min_W = Me.MinimumSize.Width
+        WindowSize_Min_H = Me.MinimumSize.Height
+        ItaijiRuijiWindow_W = 448
+        ItaijiRuijiWindow_H = 384
+        ' 行の高さは文字サイズ + 5 (小 15、中 19、大 21)
+        Moji_Size_S = 10
+        Moji_Size_M = 14
+        Moji_Size_L = 16
+        CloseMode_Normal = 0
+        CloseMode_NoQuery = 1
+
+        m_FontSize = Moji_Size_S
+        m_Font = New System.Drawing.Font("MS UI Gothic", Moji_Size_S)
+        m_sizeDefaultMainWindow = Me.Size
+        m_sizeDefaultItaijiRuijiWindow = New Size(ItaijiRuijiWindow_W, ItaijiRuijiWindow_H)
+
+        aryItaijiRuijiForm = New ArrayList
+        aryRightClickSearch = New ArrayList
+        aryHistorySearch = New ArrayList
+    End Sub
+
     ' Form は、コンポーネント一覧に後処理を実行するために dispose をオーバーライドします。
     Protected Overloads Overrides Sub Dispose(ByVal disposing As Boolean)
         ' disposing is False when called from the finalizer; other managed objects must not be
@@ -112,8 +141,8 @@ Partial Public Class FormMain
 #End Region
 
     ''' <summary>
-    ''' These are ordinary fields, not constants, so each stays Nothing or 0 until assigned, and any
-    ''' code reading them earlier gets those defaults.
+    ''' These are ordinary fields, not constants; Sub New gives them their values right after
+    ''' InitializeComponent.
     ''' </summary>
     Private APP_TITLE As String
     Private WindowSize_Min_W As Integer
@@ -124,8 +153,7 @@ Partial Public Class FormMain
     Private Moji_Size_M As Integer
     Private Moji_Size_L As Integer
     ''' <summary>
-    ''' While neither mode has been given a value, both are 0 and m_CloseMode cannot tell them
-    ''' apart.
+    ''' Sub New gives the two modes different values so that m_CloseMode can tell them apart.
     ''' </summary>
     Private CloseMode_Normal As Integer
     Private CloseMode_NoQuery As Integer
