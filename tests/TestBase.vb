@@ -152,13 +152,19 @@ Public MustInherit Class TestBase
         Next
     End Function
 
-    ' ContextMenu.Show は閉じるまで戻らないので、少し後にメニューの外をクリックして閉じる
-    Protected Shared Sub DismissPopup()
+    ' ContextMenu.Show は閉じるまで戻らないので、その間メニューの外を繰り返しクリックして閉じる
+    Protected Shared Sub WithPopupDismissed(ByVal action As Action)
+        Dim bDone As Boolean = False
         Dim th As New Threading.Thread(Sub()
-                                           Threading.Thread.Sleep(1500)
-                                           Process.Start("xdotool", "mousemove 1270 1010 click 1").WaitForExit()
+                                           Do Until bDone
+                                               Threading.Thread.Sleep(500)
+                                               Process.Start("xdotool", "mousemove 1270 1010 click 1").WaitForExit()
+                                           Loop
                                        End Sub)
         th.Start()
+        action()
+        bDone = True
+        th.Join()
     End Sub
 
     ' 検索結果ウインドウの題名
