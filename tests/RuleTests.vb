@@ -126,11 +126,7 @@ Public Class RuleTests
     <Test>
     Public Sub Print_BreaksThePageAfterFortyRows_AndStartsAgainOnTheNextJob()
         Assert.That(PrintPages({"0010500001", "0020400001", "0030300001", "0040200001"}, 4), [Is].EqualTo(2))
-        Dim doc As Drawing.Printing.PrintDocument = Member(RegBox, "PrintDocument")
-        Dim controller As New Drawing.Printing.PreviewPrintController()
-        doc.PrintController = controller
-        Run(RegBox, "ButtonPrint_Click", Nothing, EventArgs.Empty)
-        Assert.That(controller.GetPreviewPageInfo().Length, [Is].EqualTo(2))
+        Assert.That(PrintChecked(), [Is].EqualTo(2))
     End Sub
 
     <Test>

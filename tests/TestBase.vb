@@ -189,6 +189,11 @@ Public MustInherit Class TestBase
         For i As Integer = 0 To nChecked - 1
             RegView.RegBoxList(i).SelectCheckBox = True
         Next
+        Return PrintChecked()
+    End Function
+
+    ' 印刷ボタンを押し、確認も印刷ダイアログも OK で答える。印刷したページ数を返す
+    Protected Function PrintChecked() As Integer
         Dim doc As Drawing.Printing.PrintDocument = Member(RegBox, "PrintDocument")
         Dim controller As New Drawing.Printing.PreviewPrintController()
         doc.PrintController = controller
