@@ -301,9 +301,13 @@ LabelErr: Return
 
             Do While recLocal.Read
 
-                Me.ListBoxMojiResult.Items.Add(recLocal.GetString(0))
-                Me.aryRightClickSearch.Add(recLocal.GetString(1))
-                intCount += 1
+                ' "_" matches the key too, so a reading is listed only in the pass where its first
+                ' occurrence of the key sits (compared without case, as LIKE does).
+                If recLocal.GetString(1).IndexOf(Me.m_strLastSearchWord, StringComparison.OrdinalIgnoreCase) = strWideWord.Length Then
+                    Me.ListBoxMojiResult.Items.Add(recLocal.GetString(0))
+                    Me.aryRightClickSearch.Add(recLocal.GetString(1))
+                    intCount += 1
+                End If
             Loop
 
             recLocal.Close()

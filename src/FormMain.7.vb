@@ -183,7 +183,8 @@ Partial Public Class FormMain
             MenuItemEdit.MenuItems(2).Enabled = False
         End If
         Dim iData As IDataObject = Clipboard.GetDataObject()
-        If iData.GetDataPresent(DataFormats.Text) Then
+        ' Under Mono an empty clipboard gives Nothing instead of an empty data object.
+        If iData IsNot Nothing AndAlso iData.GetDataPresent(DataFormats.Text) Then
             MenuItemEdit.MenuItems(1).Enabled = True
         Else
             MenuItemEdit.MenuItems(1).Enabled = False

@@ -150,8 +150,8 @@ Partial Public Class FormMain
         Dim objData As IDataObject = Clipboard.GetDataObject
 
         ' The clipboard is checked each time the menu opens, because its contents can change while
-        ' the menu is closed.
-        If objData.GetDataPresent(DataFormats.Text) = True Then
+        ' the menu is closed. Under Mono an empty clipboard gives Nothing instead of an empty data object.
+        If objData IsNot Nothing AndAlso objData.GetDataPresent(DataFormats.Text) = True Then
             ContextYoureiKensakuMenu.MenuItems(4).Enabled = True
         Else
             ContextYoureiKensakuMenu.MenuItems(4).Enabled = False

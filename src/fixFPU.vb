@@ -3,8 +3,8 @@
 ''' </summary>
 Public Class fixFPU
 
-    ' FE_DFL_ENV ((fenv_t *) -1) を渡すと既定の浮動小数点環境に戻る
-    Private Declare Function fesetenv Lib "libc" (ByVal envp As IntPtr) As Integer
+    ' FE_DFL_ENV ((fenv_t *) -1) を渡すと既定の浮動小数点環境に戻る (fesetenv は glibc の libm にある)
+    Private Declare Function fesetenv Lib "libm.so.6" (ByVal envp As IntPtr) As Integer
 
     Public Shared Sub FixFPU()
         fesetenv(New IntPtr(-1))

@@ -20,11 +20,11 @@ Public Class JobTests
         Assert.That(p.ExitCode, [Is].EqualTo(1))
     End Sub
 
-    ' 2. 用例検索: 先頭がその字の読みが先、あとは字の位置の順。空にすると一覧も空
+    ' 2. 用例検索: 先頭がその字の読みが先、あとは字が初めて現れる位置の順に一度ずつ。空にすると一覧も空
     <Test>
     Public Sub Job02_YoureiSearchAsYouType()
         Ctl(Main, "TextBoxMojiSearch").Text = "か"
-        Assert.That(Items(Ctl(Main, "ListBoxMojiResult")), [Is].EqualTo({"彼", "上<一レ>下", "加<レ>之", "如何", "書<二>歌<一>"}))
+        Assert.That(Items(Ctl(Main, "ListBoxMojiResult")), [Is].EqualTo({"彼", "上<一レ>下", "片仮名", "加<レ>之", "如何", "書<二>歌<一>"}))
         Ctl(Main, "TextBoxMojiSearch").Text = ""
         Assert.That(Items(Ctl(Main, "ListBoxMojiResult")), [Is].Empty)
     End Sub
@@ -233,6 +233,13 @@ Public Class JobTests
         box.Focus()
         Application.DoEvents()
 
+        ' 何もコピーしていないクリップボードでは、どちらのメニューを開いても貼り付けは無効
+        Clipboard.Clear()
+        Run(Main, "ContextYoureiKensakuMenu_Popup", menu, EventArgs.Empty)
+        Run(Main, "MenuItemEdit_Popup", Member(Main, "MenuItemEdit"), EventArgs.Empty)
+        Assert.That(menu.MenuItems(4).Enabled, [Is].False)
+        Assert.That(CType(Member(Main, "MenuItemPaste"), MenuItem).Enabled, [Is].False)
+
         box.Text = "かれ"
         menu.MenuItems(7).PerformClick()
         menu.MenuItems(3).PerformClick()
@@ -243,7 +250,7 @@ Public Class JobTests
 
         menu.MenuItems(4).PerformClick()
         Assert.That(box.Text, [Is].EqualTo("かれ"))
-        Assert.That(Items(Ctl(Main, "ListBoxMojiResult")).Length, [Is].EqualTo(5))
+        Assert.That(Items(Ctl(Main, "ListBoxMojiResult")).Length, [Is].EqualTo(6))
         CType(Member(Main, "MenuItemPaste"), MenuItem).PerformClick()
         Assert.That(box.Text, [Is].EqualTo("かれかれ"))
 

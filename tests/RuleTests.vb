@@ -153,7 +153,7 @@ Public Class RuleTests
         Dim row As New Bitmap(300, 15)
         Dim g As Graphics = Graphics.FromImage(row)
         g.Clear(Color.White)
-        Run(Main, "ListBoxMojiResult_DrawItem", list, New DrawItemEventArgs(g, list.Font, New Rectangle(0, 0, 300, 15), 4, DrawItemState.None, Color.Black, Color.White))
+        Run(Main, "ListBoxMojiResult_DrawItem", list, New DrawItemEventArgs(g, list.Font, New Rectangle(0, 0, 300, 15), 5, DrawItemState.None, Color.Black, Color.White))
 
         ' 書<二>歌<一>: 「書」の後ろと「書　  歌」の後ろに一つずつ
         Dim starts As New List(Of Integer)

@@ -70,6 +70,9 @@ Public MustInherit Class TestBase
         Run(Main, "MakeUserDic", UserDic)
         g_oleCnUserDict = OpenDictionary(UserDic)
         SetField(Main, "m_formRegBox", New FormRegBox(Main))
+        fixFPU.FixFPU()
+        ' 結果ウインドウの大きさ (レジストリに無いので既定の大きさ)
+        Main.m_nowItaijiRuijiWindow = Member(Main, "m_sizeDefaultItaijiRuijiWindow")
 
         ' 用例検索欄のコンテキストメニュー (Load が作る)
         Dim menu As ContextMenu = Member(Main, "ContextYoureiKensakuMenu")

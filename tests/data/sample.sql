@@ -18,6 +18,7 @@ INSERT INTO CollocDict VALUES ('如何', 'いかん');
 INSERT INTO CollocDict VALUES ('上<一レ>下', 'かみしも');
 INSERT INTO CollocDict VALUES ('自<上>京<下>', 'みやこより');
 INSERT INTO CollocDict VALUES ('安心', 'あんしん');
+INSERT INTO CollocDict VALUES ('片仮名', 'かたかな');
 INSERT INTO RuijiDict VALUES ('0010500001', '0030300001');
 INSERT INTO RuijiDict VALUES ('0010500001', '0010500001');
 INSERT INTO RuijiDict VALUES ('0010500001', '0050100001');
