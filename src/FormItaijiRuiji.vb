@@ -130,7 +130,7 @@ Public Class FormItaijiRuiji
                 Dim init_x, init_y As Integer
 
                 init_x = g_Main_X + m_formMainMenu.AxHistoricalCrX1.Location.X + m_formMainMenu.AxHistoricalCrX1.Width + (i * 32) + 48
-                init_location = New Point(init_x, g_Main_X + (i * 32))
+                init_location = New Point(init_x, g_Main_Y + (i * 32))
                 Me.Location = init_location
             End If
         End If
@@ -179,7 +179,8 @@ Public Class FormItaijiRuiji
     End Function
 
     Public Sub ItaiSearch(ByVal strSearch As String)
-        ' Any failure jumps to ExceptionRoutine. The count update at the end is then skipped.
+        ' Any failure jumps to ExceptionRoutine. The window stays open with the samples set so
+        ' far, so their count is added there too, and closing the window takes both off.
         On Error GoTo ExceptionRoutine
 
         Me.RadioButtonJisho.Visible = False
@@ -321,7 +322,7 @@ Public Class FormItaijiRuiji
         Exit Sub
 
 ExceptionRoutine:
-        g_ViewFormCount -= 1
+        g_Kuzushi_Count += m_View_Count
         g_ErrorMessage.ShowDialog()
     End Sub
 #End Region
@@ -498,6 +499,8 @@ ExceptionRoutine:
 
         If RadioButtonJisho.Checked Then
             g_ViewOrder(CType(Me.Tag, Integer), m_NEST_LEVEL) = True
+            ' The rerun adds its count again, so the current one is taken off first.
+            g_Kuzushi_Count -= m_View_Count
             Select Case m_nSearchType
                 Case SearchType.ItaijiSearch
                     Me.ItaiSearch(m_strSearchKey)
@@ -512,6 +515,8 @@ ExceptionRoutine:
 
         If RadioButtonMoji.Checked Then
             g_ViewOrder(CType(Me.Tag, Integer), m_NEST_LEVEL) = False
+            ' The rerun adds its count again, so the current one is taken off first.
+            g_Kuzushi_Count -= m_View_Count
             Select Case m_nSearchType
                 Case SearchType.ItaijiSearch
                     Me.ItaiSearch(m_strSearchKey)
@@ -628,23 +633,26 @@ ExceptionRoutine:
                     ' The item height picks the bitmap size: 19 uses the 18 px set, 21 the 22 px
                     ' set drawn at 20 px, and any other height the 14 px set.
                     If ListBoxItaiji.ItemHeight = 19 Then
-                        Dim GaijiFile As FileStream = New FileStream(".\Gaiji\18\IMG" & strItaiji.Substring(5, 10) _
-                                                                        & ".bmp", FileMode.Open, FileAccess.Read)
-                        e.Graphics.DrawImage(Image.FromStream(GaijiFile), New RectangleF( _
+                        Using GaijiFile As FileStream = New FileStream(".\Gaiji\18\IMG" & strItaiji.Substring(5, 10) _
+                                                                        & ".bmp", FileMode.Open, FileAccess.Read), GaijiImage As Image = Image.FromStream(GaijiFile)
+                            e.Graphics.DrawImage(GaijiImage, New RectangleF( _
                                             CType(e.Bounds.X + 4, Single), CType(e.Bounds.Y, Single), _
                                             CType(18, Single), CType(18, Single)))
+                        End Using
                     ElseIf ListBoxItaiji.ItemHeight = 21 Then
-                        Dim GaijiFile As FileStream = New FileStream(".\Gaiji\22\IMG" & strItaiji.Substring(5, 10) _
-                                                                        & ".bmp", FileMode.Open, FileAccess.Read)
-                        e.Graphics.DrawImage(Image.FromStream(GaijiFile), New RectangleF( _
+                        Using GaijiFile As FileStream = New FileStream(".\Gaiji\22\IMG" & strItaiji.Substring(5, 10) _
+                                                                        & ".bmp", FileMode.Open, FileAccess.Read), GaijiImage As Image = Image.FromStream(GaijiFile)
+                            e.Graphics.DrawImage(GaijiImage, New RectangleF( _
                                             CType(e.Bounds.X + 5, Single), CType(e.Bounds.Y, Single), _
                                             CType(20, Single), CType(20, Single)))
+                        End Using
                     Else
-                        Dim GaijiFile As FileStream = New FileStream(".\Gaiji\14\IMG" & strItaiji.Substring(5, 10) _
-                                                                        & ".bmp", FileMode.Open, FileAccess.Read)
-                        e.Graphics.DrawImage(Image.FromStream(GaijiFile), New RectangleF( _
+                        Using GaijiFile As FileStream = New FileStream(".\Gaiji\14\IMG" & strItaiji.Substring(5, 10) _
+                                                                        & ".bmp", FileMode.Open, FileAccess.Read), GaijiImage As Image = Image.FromStream(GaijiFile)
+                            e.Graphics.DrawImage(GaijiImage, New RectangleF( _
                                             CType(e.Bounds.X + 3, Single), CType(e.Bounds.Y, Single), _
                                             CType(14, Single), CType(14, Single)))
+                        End Using
                     End If
                 End If
             Catch ex As System.Exception
@@ -656,6 +664,7 @@ ExceptionRoutine:
             e.Graphics.DrawString(strItaiji, e.Font, sb, _
                                     New RectangleF(e.Bounds.X, e.Bounds.Y, e.Bounds.Width, e.Bounds.Height))
         End If
+        sb.Dispose()
     End Sub
 
     Private Sub MenuItemContextRegist_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles MenuItemContextRegist.Click

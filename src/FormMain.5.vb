@@ -502,14 +502,14 @@ LabelErr: Return
                 ReDim hex(2)
 
                 jis = Integer.Parse(AxHistoricalCrX1.Code(i))
-                ' Splits the code into two bytes for code page 932. CByte rounds, so when the low
-                ' byte is 128 or more the quotient rounds up and 1 is taken off, e.g. 35999: low
-                ' byte 159, 35999 / 256 = 140.6 rounds to 141, high byte 140.
+                ' Splits the code into two bytes for code page 932. CByte rounds, so a low byte under
+                ' 128 rounds the quotient down; from 128 on, integer division drops the fraction,
+                ' e.g. 35999: low byte 159, 35999 \ 256 = 140.
                 hex(1) = jis Mod 256
                 If (hex(1) < 128) Then
                     hex(0) = CByte(jis / 256)
                 Else
-                    hex(0) = CByte(jis / 256 - 1)
+                    hex(0) = CByte(jis \ 256)
                 End If
 
                 Dim myEncoding As Encoding = Encoding.GetEncoding(932)
@@ -588,9 +588,12 @@ LabelErr: Return
         Cursor.Current = System.Windows.Forms.Cursors.Default
         Return
 
-' On error the item being filled is disposed, and the count updates at the end are skipped.
+' On error the item being filled is disposed and the rest stay empty; in mode 0 the view's
+' count, taken off above, is added back, and the cursor is restored.
 ErrExit:
         Me.KuzushijiViewResult.KuzushijiList(i).Dispose()
+        If Me.AxHistoricalCrX1.RecogMode = 0 Then g_Kuzushi_Count += Me.m_View_Count
+        Cursor.Current = System.Windows.Forms.Cursors.Default
 
     End Sub
 
@@ -614,20 +617,24 @@ ErrExit:
             ' any other height uses 14-pixel images.
             If m_Motoji.Substring(0, 5) = "<IMG " Then
                 If CInt(Me.LB_MotojiKouho.ItemHeight) = 19 Then
-                    Dim i As New System.IO.FileStream(".\Gaiji\18\IMG" & m_Motoji.Substring(5, 10) & ".bmp", FileMode.Open, FileAccess.Read)
-                    e.Graphics.DrawImage(Image.FromStream(i), New RectangleF(CType(e.Bounds.X + 4, Single), e.Bounds.Y, 18, 18))
+                    Using i As New System.IO.FileStream(".\Gaiji\18\IMG" & m_Motoji.Substring(5, 10) & ".bmp", FileMode.Open, FileAccess.Read), img As Image = Image.FromStream(i)
+                        e.Graphics.DrawImage(img, New RectangleF(CType(e.Bounds.X + 4, Single), e.Bounds.Y, 18, 18))
+                    End Using
                 ElseIf CInt(Me.LB_MotojiKouho.ItemHeight) = 21 Then
-                    Dim i As New System.IO.FileStream(".\Gaiji\22\IMG" & m_Motoji.Substring(5, 10) & ".bmp", FileMode.Open, FileAccess.Read)
-                    e.Graphics.DrawImage(Image.FromStream(i), New RectangleF(CType(e.Bounds.X + 5, Single), e.Bounds.Y, 20, 20))
+                    Using i As New System.IO.FileStream(".\Gaiji\22\IMG" & m_Motoji.Substring(5, 10) & ".bmp", FileMode.Open, FileAccess.Read), img As Image = Image.FromStream(i)
+                        e.Graphics.DrawImage(img, New RectangleF(CType(e.Bounds.X + 5, Single), e.Bounds.Y, 20, 20))
+                    End Using
                 Else
-                    Dim i As New System.IO.FileStream(".\Gaiji\14\IMG" & m_Motoji.Substring(5, 10) & ".bmp", FileMode.Open, FileAccess.Read)
-                    e.Graphics.DrawImage(Image.FromStream(i), New RectangleF(CType(e.Bounds.X + 3, Single), e.Bounds.Y, 14, 14))
+                    Using i As New System.IO.FileStream(".\Gaiji\14\IMG" & m_Motoji.Substring(5, 10) & ".bmp", FileMode.Open, FileAccess.Read), img As Image = Image.FromStream(i)
+                        e.Graphics.DrawImage(img, New RectangleF(CType(e.Bounds.X + 3, Single), e.Bounds.Y, 14, 14))
+                    End Using
                 End If
             End If
         Else
             e.Graphics.DrawString(m_Motoji, e.Font, bs, _
                                   New RectangleF(CType(e.Bounds.X + 2, Single), e.Bounds.Y, e.Bounds.Width, e.Bounds.Height))
         End If
+        bs.Dispose()
 
     End Sub
 
@@ -672,6 +679,7 @@ ErrExit:
             frmMsg.mb_OK.Location = New Point(184, 64)
             frmMsg.mb_Cancel.Visible = False
             frmMsg.ShowDialog()
+            objForm.Dispose()
             Return False
         End If
 
@@ -679,6 +687,7 @@ ErrExit:
 
         If strSearchWord = "" Then
             g_ViewFormCount -= 1
+            objForm.Dispose()
             Return False
         ElseIf strSearchWord <> "より" Then
             ' Every key except "より" is cut to its first character.
@@ -696,6 +705,7 @@ ErrExit:
             frmMsg.ShowDialog()
 
             g_ViewFormCount -= 1
+            objForm.Dispose()
 
             Return False
         End If
@@ -745,6 +755,7 @@ errFormLoad:
             frmMsg.mb_OK.Location = New Point(184, 64)
             frmMsg.mb_Cancel.Visible = False
             frmMsg.ShowDialog()
+            objForm.Dispose()
             Return
         End If
 

@@ -141,7 +141,7 @@ Partial Public Class FormMain
             MenuItemClear.Enabled = False
             AxHistoricalCrX1.Show()
             ' Recomputes the layout now that the control is shown on this tab.
-            OnResize(Nothing)
+            OnResize(EventArgs.Empty)
         End If
     End Sub
 
@@ -318,7 +318,7 @@ Partial Public Class FormMain
         If (Not (Object.ReferenceEquals(resizeEA, Nothing))) Then
 
             ' Re-trigger resize
-            MyBase.OnResize(resizeEA)
+            OnResize(resizeEA)
             resizeEA = Nothing
 
             ' We are done getting idle time, so shut down the idle

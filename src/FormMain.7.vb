@@ -49,8 +49,8 @@ Partial Public Class FormMain
                 strSpacer = strWord.Substring(0, strWord.IndexOf("<"))
                 ' "一レ" is tested before the single-character marks because its first character
                 ' is "一". In the other order, every "一レ" mark would be drawn with the "一"
-                ' image.
-                If strWord.Substring(strWord.IndexOf("<") + 1, 2) = "一レ" Then
+                ' image. Mid stops at the end of the row, so a row cut off after "<" does not throw.
+                If Mid(strWord, strWord.IndexOf("<") + 2, 2) = "一レ" Then
                     sizeF = e.Graphics.MeasureString(strWord.Substring(0, strWord.IndexOf("<")), ListBoxMojiResult.Font)
                     ' m_FontSize must hold a Moji_Size_* value here, which is why the font
                     ' menu handlers overwrite it after ChangeDisplayFont. With any other value
@@ -69,7 +69,7 @@ Partial Public Class FormMain
                             New RectangleF(e.Bounds.X + CType(sizeF.Width, Integer), e.Bounds.Y, 10, 20))
                     End If
 
-                ElseIf strWord.Substring(strWord.IndexOf("<") + 1, 1) = "一" Then
+                ElseIf Mid(strWord, strWord.IndexOf("<") + 2, 1) = "一" Then
                     sizeF = e.Graphics.MeasureString(strWord.Substring(0, strWord.IndexOf("<")), ListBoxMojiResult.Font)
                     If m_FontSize = Moji_Size_S Then
                         e.Graphics.DrawImage(m_imgIchi, _
@@ -84,7 +84,7 @@ Partial Public Class FormMain
                             New RectangleF(e.Bounds.X + CType(sizeF.Width, Integer), e.Bounds.Y, 10, 20))
                     End If
 
-                ElseIf strWord.Substring(strWord.IndexOf("<") + 1, 1) = "二" Then
+                ElseIf Mid(strWord, strWord.IndexOf("<") + 2, 1) = "二" Then
                     sizeF = e.Graphics.MeasureString(strWord.Substring(0, strWord.IndexOf("<")), ListBoxMojiResult.Font)
                     If m_FontSize = Moji_Size_S Then
                         e.Graphics.DrawImage(m_imgNi, _
@@ -99,7 +99,7 @@ Partial Public Class FormMain
                             New RectangleF(e.Bounds.X + CType(sizeF.Width, Integer), e.Bounds.Y, 10, 20))
                     End If
 
-                ElseIf strWord.Substring(strWord.IndexOf("<") + 1, 1) = "上" Then
+                ElseIf Mid(strWord, strWord.IndexOf("<") + 2, 1) = "上" Then
                     sizeF = e.Graphics.MeasureString(strWord.Substring(0, strWord.IndexOf("<")), ListBoxMojiResult.Font)
                     If m_FontSize = Moji_Size_S Then
                         e.Graphics.DrawImage(m_imgUe, _
@@ -114,7 +114,7 @@ Partial Public Class FormMain
                             New RectangleF(e.Bounds.X + CType(sizeF.Width, Integer), e.Bounds.Y, 10, 20))
                     End If
 
-                ElseIf strWord.Substring(strWord.IndexOf("<") + 1, 1) = "下" Then
+                ElseIf Mid(strWord, strWord.IndexOf("<") + 2, 1) = "下" Then
                     sizeF = e.Graphics.MeasureString(strWord.Substring(0, strWord.IndexOf("<")), ListBoxMojiResult.Font)
                     If m_FontSize = Moji_Size_S Then
                         e.Graphics.DrawImage(m_imgShita, _
@@ -129,7 +129,7 @@ Partial Public Class FormMain
                             New RectangleF(e.Bounds.X + CType(sizeF.Width, Integer), e.Bounds.Y, 10, 20))
                     End If
 
-                ElseIf strWord.Substring(strWord.IndexOf("<") + 1, 1) = "レ" Then
+                ElseIf Mid(strWord, strWord.IndexOf("<") + 2, 1) = "レ" Then
                     sizeF = e.Graphics.MeasureString(strWord.Substring(0, strWord.IndexOf("<")), ListBoxMojiResult.Font)
                     If m_FontSize = Moji_Size_S Then
                         e.Graphics.DrawImage(m_imgRe, _
@@ -152,6 +152,7 @@ Partial Public Class FormMain
                 strWord = strSpacer
             End While
         End If
+        brushfore.Dispose()
     End Sub
 
     Private Function AllDeleteGtLtSign(ByVal strWord As String) As String
@@ -364,7 +365,8 @@ Partial Public Class FormMain
 
     Private Sub MenuItemContextRegist_Click(ByVal sender As Object, _
             ByVal e As System.EventArgs) Handles MenuItemContextRegist.Click
-        If AddListBox(KuzushijiViewResult.KuzushijiList(KuzushijiViewResult.SelectControl).KuzushijiCode) Then
+        ' A SelectControl value below zero means no result is selected, and nothing is registered.
+        If KuzushijiViewResult.SelectControl >= 0 AndAlso AddListBox(KuzushijiViewResult.KuzushijiList(KuzushijiViewResult.SelectControl).KuzushijiCode) Then
 
             ' CheckMark marks the result as registered. It is set only when the insert
             ' succeeded, so the view matches the user list.
@@ -424,9 +426,9 @@ Partial Public Class FormMain
     Private Sub MenuItemMainRegist_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) _
             Handles MenuItemMainRegist.Click
         Dim msgbox As New FormMsgbox
-        ' Any nonzero count is treated as True here. With no results the error dialog is shown
-        ' instead.
-        If KuzushijiViewResult.Count Then
+        ' Any nonzero count is treated as True here. With no results, or none selected, the error
+        ' dialog is shown instead.
+        If KuzushijiViewResult.Count AndAlso KuzushijiViewResult.SelectControl >= 0 Then
             If AddListBox(KuzushijiViewResult.KuzushijiList(KuzushijiViewResult.SelectControl).KuzushijiCode) Then
                 KuzushijiViewResult.KuzushijiList(KuzushijiViewResult.SelectControl).CheckMark = True
             End If

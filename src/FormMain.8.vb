@@ -182,7 +182,7 @@ Partial Public Class FormMain
         If (Me.Location.X < 0 And Me.Location.Y < 0) Then
         Else
             g_Main_X = Me.Location.X
-            g_Main_X = Me.Location.Y
+            g_Main_Y = Me.Location.Y
         End If
     End Sub
     Public Sub RedrawAllWindows()

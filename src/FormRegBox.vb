@@ -445,12 +445,11 @@ Public Class FormRegBox
                 ' Load the list box data
                 Me.LoadUserDict()
                 bResult = True
+                g_Kuzushi_Count -= 1
             Else
                 bResult = False
             End If
 
-
-            g_Kuzushi_Count -= 1
 
 
         Catch oExcept As Exception
@@ -518,7 +517,7 @@ Public Class FormRegBox
                         Me.m_CheckBoxStatus(pCount) = False
                         Me.RegBoxView.RegBoxList(pCount).SelectCheckBox = False
                     Next
-                    g_Kuzushi_Count -= 1
+                    g_Kuzushi_Count -= nCheckBox
                     ' Load the list box data
                     Me.LoadUserDict()
                 End If
@@ -601,6 +600,7 @@ Public Class FormRegBox
         If nRowCount <= 0 Then
             Me.RegBoxView.Count = 0
             Me.AllEnable(False)
+            Me.ResumeLayout(True)
             Exit Sub
         End If
         Me.RegBoxView.Count = nRowCount
@@ -887,9 +887,9 @@ Public Class FormRegBox
                         End Try
                     End While
                 End If
-                ' A Memo1 longer than 29 lines keeps only its first 28. With the 12 reserved rows
+                ' A Memo1 longer than 28 lines keeps only its first 28. With the 12 reserved rows
                 ' it then needs at most 28 + 12 = 40 rows, the whole budget of an empty page.
-                If splitList1.Count > 29 Then
+                If splitList1.Count > 28 Then
                     For k = splitList1.Count - 1 To 28 Step -1
                         splitList1.RemoveAt(k)
                     Next
@@ -930,10 +930,10 @@ Public Class FormRegBox
                     End While
                 End If
 
-                ' When both memos together exceed 29 lines, Memo2 is cut so the pair totals 28.
+                ' When both memos together exceed 28 lines, Memo2 is cut so the pair totals 28.
                 ' For example, 10 Memo1 lines and 25 Memo2 lines leave 18 Memo2 lines, and 28
                 ' Memo1 lines remove Memo2 entirely.
-                If splitList1.Count + splitList2.Count > 29 Then
+                If splitList1.Count + splitList2.Count > 28 Then
                     For k = splitList2.Count - 1 To 28 - splitList1.Count Step -1
                         splitList2.RemoveAt(k)
                     Next

@@ -51,6 +51,7 @@ Public Module ModuleCommon
     Public g_nShowSplashTime As Integer
     Public g_ViewUsage As Boolean
     Public g_Main_X As Integer
+    Public g_Main_Y As Integer
 
     'リストボックスウインドウの位置と大きさ
     Public g_nowListBoxLoc As Point

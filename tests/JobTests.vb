@@ -46,13 +46,21 @@ Public Class JobTests
         Assert.That(view.KuzushijiList(0).KuzushijiImage.Width, [Is].EqualTo(64))
         Assert.That({view.KuzushijiList(0).CheckMark, view.KuzushijiList(1).CheckMark}, [Is].EqualTo({False, True}))
         Assert.That(Ctl(w, "LabelSearchResult").Text, [Is].EqualTo("検索結果は 3 件です"))
-        Assert.That(Items(Ctl(w, "ListBoxItaiji")), [Is].EqualTo({"加", "可", "閑"}))
+        Assert.That(Items(Ctl(w, "ListBoxItaiji")), [Is].EqualTo({"加", "可", "閑", "<IMG 0000000001>"}))
+        DrawRow(w, "ListBoxItaiji_DrawItem", Ctl(w, "ListBoxItaiji"), 3)
+        AssertGaijiClosed()
         Assert.That(MenuTexts(Member(Main, "MenuItemRireki"))(0), [Is].EqualTo("くずし字:か"))
 
         Ctl(Main, "TextBoxMojiSearch").Text = "龍"
         Run(Main, "TextBoxMojiSearch_KeyPress", Nothing, New KeyPressEventArgs(Chr(13)))
         Assert.That(Dialogs.Seen, [Is].EqualTo({"検索エラー:該当するくずし字がありません。"}))
         Assert.That(ResultWindows.Count, [Is].EqualTo(1))
+
+        ' 主ウインドウが X 0 以下にあれば、覚えた主ウインドウの位置から右下へずらして開く
+        Main.Location = New Point(-20, 120)
+        Main.ShowItaijiForm("あ")
+        Dim pad As Control = Member(Main, "AxHistoricalCrX1")
+        Assert.That(CType(ResultWindows(1), Form).Location, [Is].EqualTo(New Point(-20 + pad.Left + pad.Width + 32 + 48, 120 + 32)))
     End Sub
 
     ' 4. 用例一覧から: ダブルクリックで読みの一字ごとにウインドウ、右クリックで一字ずつとすべて表示
@@ -90,6 +98,7 @@ Public Class JobTests
 
         CType(Ctl(w, "RadioButtonJisho"), RadioButton).Checked = True
         Assert.That(Codes(view), [Is].EqualTo({"0010500001", "0020400001", "0030300001", "0050100001"}))
+        Assert.That(g_Kuzushi_Count, [Is].EqualTo(4))
 
         Run(Member(view.KuzushijiList(3), "PictureBoxKuzushiji"), "OnDoubleClick", EventArgs.Empty)
         Assert.That(w.Text, [Is].EqualTo("字典 - 類似文字検索結果"))
@@ -99,6 +108,7 @@ Public Class JobTests
         Assert.That(w.Text, [Is].EqualTo("用例辞典 - 類似文字検索結果"))
         Assert.That(Codes(view), [Is].EqualTo({"0010500001", "0020400001", "0030300001", "0050100001"}))
         Assert.That(ResultWindows.Count, [Is].EqualTo(1))
+        Assert.That(g_Kuzushi_Count, [Is].EqualTo(4))
     End Sub
 
     ' 6. 手書き検索: 認識で結果ともと字体候補、モードボタンで漢字一覧、検索数で候補の数
@@ -112,7 +122,9 @@ Public Class JobTests
         Assert.That(Codes(view).Length, [Is].EqualTo(12))
         Assert.That(view.KuzushijiList(3).DictionaryText & view.KuzushijiList(3).Motoji1Text, [Is].EqualTo("字典礼"))
         Assert.That(Items(Member(Main, "LB_MotojiKouho")), _
-                    [Is].EqualTo({"加", "か", "可", "礼", "れ", "連", "安", "あ", "阿", "左", "さ", "佐", "太", "た", "多", "奈", "な"}))
+                    [Is].EqualTo({"加", "か", "可", "礼", "れ", "連", "安", "あ", "阿", "左", "さ", "佐", "太", "た", "多", "奈", "な", "<IMG 0000000001>"}))
+        DrawRow(Main, "LB_MotojiKouho_DrawItem", Member(Main, "LB_MotojiKouho"), 17)
+        AssertGaijiClosed()
 
         CType(Member(Main, "ComboGyousouResult"), ComboBox).SelectedIndex = 0
         Assert.That(Codes(view).Length, [Is].EqualTo(10))
@@ -159,6 +171,18 @@ Public Class JobTests
         Dim pages As Integer = PrintPages({"0010500001", "0030300001"}, 1)
         Assert.That(Dialogs.Seen(0), [Is].EqualTo("印刷確認:チェックマークのついた画像が印刷されます。よろしいですか？"))
         Assert.That(pages, [Is].EqualTo(1))
+
+        ' メモが合わせて 29 行になる項目も、28 行に詰めて空のページに収まる
+        RegView.RegBoxList(0).Memo1Text = Replace(Space(19), " ", "メモ" & vbCrLf) & "メモ"
+        RegView.RegBoxList(0).Memo2Text = Replace(Space(8), " ", "メモ" & vbCrLf) & "メモ"
+        Dim doc As Drawing.Printing.PrintDocument = Member(RegBox, "PrintDocument")
+        Dim nPages As Integer = 0
+        ' 終わらない印刷は 5 ページで止める
+        AddHandler doc.PrintPage, Sub(s As Object, e As Drawing.Printing.PrintPageEventArgs)
+                                      nPages += 1
+                                      If nPages >= 5 Then e.HasMorePages = False
+                                  End Sub
+        Assert.That(PrintChecked(), [Is].EqualTo(1))
     End Sub
 
     ' 9. 履歴: 新しい順、クリックで再検索、履歴のクリア

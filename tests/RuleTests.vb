@@ -163,6 +163,10 @@ Public Class RuleTests
         Assert.That(starts.Count, [Is].EqualTo(2))
         Assert.That(starts(0), [Is].EqualTo(CInt(g.MeasureString("書", list.Font).Width)).Within(1))
         Assert.That(starts(1), [Is].EqualTo(CInt(g.MeasureString("書　  歌", list.Font).Width)).Within(1))
+
+        ' 終わりが "<" とその後の一字までの行も描ける
+        list.Items.Add("書<一")
+        DrawRow(Main, "ListBoxMojiResult_DrawItem", list, list.Items.Count - 1)
     End Sub
 
     ' リストボックスの行のくずし字コード

@@ -33,10 +33,17 @@ Public Class SampleInstall
             Next
             cn.Close()
         Next
+        ' 外字の画像 (作業フォルダの Gaiji\14, 18, 22): プログラムはインストールフォルダを作業フォルダとして読む
+        For Each nSize As Integer In New Integer() {14, 18, 22}
+            Directory.CreateDirectory(Path.Combine(Folder, "Gaiji", nSize.ToString()))
+            Call New Bitmap(nSize, nSize).Save(Path.Combine(Folder, "Gaiji", nSize.ToString(), "IMG0000000001.bmp"), Imaging.ImageFormat.Bmp)
+        Next
+        Environment.CurrentDirectory = Folder
     End Sub
 
     <OneTimeTearDown>
     Public Sub RemoveFolder()
+        Environment.CurrentDirectory = TestContext.CurrentContext.WorkDirectory
         Directory.Delete(Folder, True)
     End Sub
 End Class
@@ -219,6 +226,19 @@ Public MustInherit Class TestBase
     Protected Shared Function UserDictCount() As Integer
         Return CInt(New OleDbCommand("SELECT Count(*) FROM UserDict", g_oleCnUserDict).ExecuteScalar())
     End Function
+
+    ' 外字の画像を描いた後、どのファイルも開いたままになっていない (開いていれば共有違反で開けない)
+    Protected Shared Sub AssertGaijiClosed()
+        For Each strSize As String In New String() {"14", "18", "22"}
+            File.Open(Path.Combine("Gaiji", strSize, "IMG0000000001.bmp"), FileMode.Open, FileAccess.ReadWrite, FileShare.None).Close()
+        Next
+    End Sub
+
+    ' 一覧 list の nIndex 行を、その DrawItem ハンドラ strHandler (form のもの) で描く
+    Protected Shared Sub DrawRow(ByVal form As Form, ByVal strHandler As String, ByVal list As ListBox, ByVal nIndex As Integer)
+        Dim g As Graphics = Graphics.FromImage(New Bitmap(300, 25))
+        Run(form, strHandler, list, New DrawItemEventArgs(g, list.Font, New Rectangle(0, 0, 300, 25), nIndex, DrawItemState.None, Color.Black, Color.White))
+    End Sub
 
     Protected Shared Function Items(ByVal list As ListBox) As String()
         Dim ary As New List(Of String)

@@ -10,7 +10,7 @@ INSERT INTO SourceDict VALUES ('0070100001', '左', 'さ', '', 'さ', '字典', 
 INSERT INTO SourceDict VALUES ('0070200001', '佐', 'さ', '', 'さ', '字典', '人部', '72');
 INSERT INTO SourceDict VALUES ('0080100001', '太', 'た', '', 'た', '字典', '大部', '81');
 INSERT INTO SourceDict VALUES ('0080200001', '多', 'た', '', 'た', '字典', '夕部', '82');
-INSERT INTO SourceDict VALUES ('0090100001', '奈', 'な', '', 'な', '字典', '大部', '91');
+INSERT INTO SourceDict VALUES ('0090100001', '奈', 'な', '<IMG 0000000001>', 'な', '字典', '大部', '91');
 INSERT INTO CollocDict VALUES ('書<二>歌<一>', 'うたをかく');
 INSERT INTO CollocDict VALUES ('加<レ>之', 'しかのみならず');
 INSERT INTO CollocDict VALUES ('彼', 'かれ');
@@ -28,3 +28,4 @@ INSERT INTO RuijiDict VALUES ('0050100001', '0050100001');
 INSERT INTO ItaiDict VALUES ('か', '可', 2);
 INSERT INTO ItaiDict VALUES ('か', '閑', 3);
 INSERT INTO ItaiDict VALUES ('か', '加', 1);
+INSERT INTO ItaiDict VALUES ('か', '<IMG 0000000001>', 4);
