@@ -1,4 +1,4 @@
-Imports AxHISTORICALCRXCONTROLLib
+Imports AxHistoricalCrXControl
 Imports KuzushijiComponent
 
 Partial Public Class FormMain
