@@ -203,7 +203,7 @@ Partial Class FormItaijiRuiji
         Me.KuzushijiViewRuiji.BorderStyle = System.Windows.Forms.BorderStyle.None
         Me.KuzushijiViewRuiji.Count = 0
         Me.KuzushijiViewRuiji.Font = New System.Drawing.Font("MS UI Gothic", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(128, Byte))
-        Me.KuzushijiViewRuiji.KuzushijiControlBackColor = CType(0, Byte)
+        Me.KuzushijiViewRuiji.KuzushijiControlBackColor = KuzushijiComponent.KuzushijiView.eKuzushijiControlBackColor.eKuzushijiView
         Me.KuzushijiViewRuiji.Location = New System.Drawing.Point(8, 8)
         Me.KuzushijiViewRuiji.Name = "KuzushijiViewRuiji"
         Me.KuzushijiViewRuiji.Size = New System.Drawing.Size(336, 208)

@@ -44,7 +44,7 @@ Public Class FormItaijiRuiji
     ''' <summary>
     ''' Holds a SearchType value. With NoSearch, the sort radio buttons rerun nothing.
     ''' </summary>
-    Dim m_nSearchType As Integer = 0
+    Dim m_nSearchType As Integer = SearchType.NoSearch
 
     Dim m_X As Integer
     Dim m_Y As Integer

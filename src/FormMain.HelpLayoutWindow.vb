@@ -272,13 +272,13 @@ Partial Public Class FormMain
         End If
 
         'タブコントロールのサイズを決定する
-        If g_OS_Type <> 7 Then
+        If g_OS_Type <> OS.WinVista Then
             TabControl.Size = New System.Drawing.Size(Me.Size.Width - 24, Me.Size.Height - 67)
         Else
             TabControl.Size = New System.Drawing.Size(Me.Size.Width - 30, Me.Size.Height - 73)
         End If
 
-        If g_OS_Type <> 7 Then
+        If g_OS_Type <> OS.WinVista Then
             If ((Me.Size.Width - TabControl.Size.Width) < 24) Then
                 TabControl.Size = New System.Drawing.Size(Me.Size.Width - 24, Me.Size.Height - 67)
             End If
@@ -300,7 +300,7 @@ Partial Public Class FormMain
         BackPanel.Size = New System.Drawing.Size(Me.Size.Width - 40, Me.Size.Height - AxHistoricalCrX1.Height - 145)
         KuzushijiViewResult.Size = New System.Drawing.Size(BackPanel.Size.Width - 5, Me.Size.Height - AxHistoricalCrX1.Height - 148)
 
-        If g_OS_Type <> 7 Then
+        If g_OS_Type <> OS.WinVista Then
             KuzushijiViewResult.Location = New Point(0, 0)
             ListBoxKaisho.Size = New System.Drawing.Size(TabControl.Size.Width - 24, Me.Size.Height - AxHistoricalCrX1.Height - 145)
         Else

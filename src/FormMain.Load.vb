@@ -51,7 +51,7 @@ Partial Public Class FormMain
             .Text = "エラー"
             .Label1.Text = _
                 "くずし字画像の表示が多すぎるため、検索に問題が発生する可能性があります。" _
-              + Chr(10) + Chr(10) _
+              + vbLf + vbLf _
               + "不要な検索結果ウインドウを閉じて、再度検索を行ってください。"
 
             With .mb_OK

@@ -495,8 +495,8 @@ Partial Public Class FormMain
         msgbox.ShowDialog()
         If g_dailog_button Then
             Me.Size = m_sizeDefaultMainWindow
-            m_nowItaijiRuijiWindow.Width = 448
-            m_nowItaijiRuijiWindow.Height = 384
+            m_nowItaijiRuijiWindow.Width = ItaijiRuijiWindow_W
+            m_nowItaijiRuijiWindow.Height = ItaijiRuijiWindow_H
             Dim formGyouSho As FormItaijiRuiji
             Dim nCount As Integer
             For nCount = aryItaijiRuijiForm.Count - 1 To 0 Step -1
@@ -516,8 +516,9 @@ Partial Public Class FormMain
     End Sub
 
     ''' <summary>
-    ''' nType 0, 1 and 2 select the S, M and L sizes, and any other value falls back to S. Row
-    ''' height is the point size plus 5, so a size of 12 gives rows 17 pixels high.
+    ''' nType is a DisplayFontSize: SmallSize, MediumSize and BigSize select the S, M and L sizes,
+    ''' and any other value falls back to S. Row height is the point size plus 5, so a size of 12
+    ''' gives rows 17 pixels high.
     ''' </summary>
     Public Sub ChangeDisplayFont(ByVal nType As Integer)
 
@@ -525,23 +526,23 @@ Partial Public Class FormMain
         Dim nInterval As Integer
 
         Dim nCount As Integer
-        ' This stores the index, not the size. Callers that need DrawItem to find its images
-        ' replace it with the matching Moji_Size_* value afterwards.
+        ' This stores the DisplayFontSize, not the size. Callers that need DrawItem to find its
+        ' images replace it with the matching Moji_Size_* value afterwards.
         m_FontSize = nType
         Select Case nType
-            Case 0
+            Case DisplayFontSize.SmallSize
                 font = New Font("MS UI Gothic", Moji_Size_S)
                 nInterval = Moji_Size_S + 5
                 ListBoxMojiResult.ItemHeight = Moji_Size_S + 5
                 ListBoxKaisho.ItemHeight = Moji_Size_S + 5
                 LB_MotojiKouho.ItemHeight = Moji_Size_S + 5
-            Case 1
+            Case DisplayFontSize.MediumSize
                 font = New Font("MS UI Gothic", Moji_Size_M)
                 nInterval = Moji_Size_M + 5
                 ListBoxMojiResult.ItemHeight = Moji_Size_M + 5
                 ListBoxKaisho.ItemHeight = Moji_Size_M + 5
                 LB_MotojiKouho.ItemHeight = Moji_Size_M + 5
-            Case 2
+            Case DisplayFontSize.BigSize
                 font = New Font("MS UI Gothic", Moji_Size_L)
                 nInterval = Moji_Size_L + 5
                 ListBoxMojiResult.ItemHeight = Moji_Size_L + 5
@@ -571,34 +572,34 @@ Partial Public Class FormMain
 
     Private Sub MenuItemFontSize_S_Click(ByVal sender As System.Object, _
             ByVal e As System.EventArgs) Handles MenuItemFontSize_S.Click
-        ChangeDisplayFont(0)
+        ChangeDisplayFont(DisplayFontSize.SmallSize)
         MenuItemFontSize_S.Checked = True
         MenuItemFontSize_M.Checked = False
         MenuItemFontSize_L.Checked = False
-        ' Must come after ChangeDisplayFont, which stores 0 in m_FontSize, while DrawItem
-        ' compares against Moji_Size_S.
+        ' Must come after ChangeDisplayFont, which stores DisplayFontSize.SmallSize in m_FontSize,
+        ' while DrawItem compares against Moji_Size_S.
         m_FontSize = Moji_Size_S
     End Sub
 
     Private Sub MenuItemFontSize_M_Click(ByVal sender As System.Object, _
             ByVal e As System.EventArgs) Handles MenuItemFontSize_M.Click
-        ChangeDisplayFont(1)
+        ChangeDisplayFont(DisplayFontSize.MediumSize)
         MenuItemFontSize_S.Checked = False
         MenuItemFontSize_M.Checked = True
-        ' Must come after ChangeDisplayFont, which stores 1 in m_FontSize, while DrawItem
-        ' compares against Moji_Size_M.
+        ' Must come after ChangeDisplayFont, which stores DisplayFontSize.MediumSize in m_FontSize,
+        ' while DrawItem compares against Moji_Size_M.
         m_FontSize = Moji_Size_M
         MenuItemFontSize_L.Checked = False
     End Sub
 
     Private Sub MenuItemFontSize_L_Click(ByVal sender As System.Object, _
             ByVal e As System.EventArgs) Handles MenuItemFontSize_L.Click
-        ChangeDisplayFont(2)
+        ChangeDisplayFont(DisplayFontSize.BigSize)
         MenuItemFontSize_S.Checked = False
         MenuItemFontSize_M.Checked = False
         MenuItemFontSize_L.Checked = True
-        ' Must come after ChangeDisplayFont, which stores 2 in m_FontSize, while DrawItem
-        ' compares against Moji_Size_L.
+        ' Must come after ChangeDisplayFont, which stores DisplayFontSize.BigSize in m_FontSize,
+        ' while DrawItem compares against Moji_Size_L.
         m_FontSize = Moji_Size_L
     End Sub
 

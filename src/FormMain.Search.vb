@@ -181,7 +181,7 @@ LabelErr: Return
 
         ' Enter runs the search and ESC is swallowed; both are marked handled so the TextBox does
         ' not process the key.
-        If e.KeyChar = Chr(13) Then
+        If e.KeyChar = ControlChars.Cr Then
             e.Handled = True
             Me.SearchYourei()
         ElseIf e.KeyChar = Chr(27) Then

@@ -19,7 +19,7 @@ Public Class FormRegBox
     Private m_Resize As Boolean
 
     ''' <summary>
-    ''' LoadUserDict relies on these numbers, selecting ORDER BY on the literal values 0 to 7.
+    ''' The sort order of the list; LoadUserDict picks its ORDER BY clause by it.
     ''' </summary>
     Private Enum SortType As Integer
         RegDateASC = 0
@@ -254,7 +254,7 @@ Public Class FormRegBox
 
         'SelectBoxの位置。サイズ変更
         pictureSizeX = Me.RegBoxView.Width - Me.ButtonRegDate.Width - Me.ButtonKuzushiji.Width - 26
-        If g_OS_Type <> 7 Then
+        If g_OS_Type <> OS.WinVista Then
             SpaceSizeX = CInt(pictureSizeX / 2) + 3
             ButtonMemo1.Width = SpaceSizeX
             ButtonMemo2.Width = pictureSizeX - SpaceSizeX + 8
@@ -612,21 +612,21 @@ Public Class FormRegBox
 
         'Change the sort according to the button
         Select Case m_nSortType
-            Case 0
+            Case SortType.RegDateASC
                 strSQL &= "ORDER BY MakeDate"
-            Case 1
+            Case SortType.RegDateDESC
                 strSQL &= "ORDER BY MakeDate DESC"
-            Case 2
+            Case SortType.KuzushijiASC
                 strSQL &= "ORDER BY Code"
-            Case 3
+            Case SortType.KuzushijiDESC
                 strSQL &= "ORDER BY Code DESC"
-            Case 4
+            Case SortType.Memo1ASC
                 strSQL &= "ORDER BY Memo1"
-            Case 5
+            Case SortType.Memo1DESC
                 strSQL &= "ORDER BY Memo1 DESC"
-            Case 6
+            Case SortType.Memo2ASC
                 strSQL &= "ORDER BY Memo2"
-            Case 7
+            Case SortType.Memo2DESC
                 strSQL &= "ORDER BY Memo2 DESC"
         End Select
 
