@@ -120,14 +120,14 @@ Public Class FormItaijiRuiji
                 ' keeping a 96 px margin. Otherwise the designer location stands.
                 If screen_size.Width - init_location.X - screen_all_size.Width - m_formMainMenu.AxHistoricalCrX1.Width - 96 > 0 _
                 And screen_size.Height - init_location.Y - screen_all_size.Height > 0 Then
-                    Dim init_x, init_y As Integer
+                    Dim init_x As Integer
 
                     init_x = init_location.X + m_formMainMenu.AxHistoricalCrX1.Location.X + m_formMainMenu.AxHistoricalCrX1.Width + (i * 32) + 48
                     init_location = New Point(init_x, init_location.Y + (i * 32))
                     Me.Location = init_location
                 End If
             Else
-                Dim init_x, init_y As Integer
+                Dim init_x As Integer
 
                 init_x = g_Main_X + m_formMainMenu.AxHistoricalCrX1.Location.X + m_formMainMenu.AxHistoricalCrX1.Width + (i * 32) + 48
                 init_location = New Point(init_x, g_Main_Y + (i * 32))
@@ -252,7 +252,6 @@ Public Class FormItaijiRuiji
         Dim strMotoji1 As String
         Dim strMotoji2 As String
         Dim strMotoji3 As String
-        Dim strYomigana As String
         Dim strToolTip As String
 
         KuzushijiViewRuiji.KuzushijiControlBackColor = KuzushijiComponent.KuzushijiView.eKuzushijiControlBackColor.eKuzushijiView
@@ -408,12 +407,11 @@ ExceptionRoutine:
         Me.KuzushijiViewRuiji.KuzushijiControlBackColor = KuzushijiComponent.KuzushijiView.eKuzushijiControlBackColor.eHistoricalView
         Me.KuzushijiViewRuiji.Count = aryRuiji.Count()
 
-        Me.LabelSearchResult.Text = "検索結果は" & CType(aryRuiji.Count, String) & "件です"
+        Me.LabelSearchResult.Text = "検索結果は" & aryRuiji.Count & "件です"
 
         Dim strMotoji1 As String
         Dim strMotoji2 As String
         Dim strMotoji3 As String
-        Dim strYomigana As String
         Dim strToolTip As String
 
         For lLoopIndex = 0 To aryRuiji.Count - 1
@@ -636,22 +634,19 @@ ExceptionRoutine:
                         Using GaijiFile As FileStream = New FileStream(".\Gaiji\18\IMG" & strItaiji.Substring(5, 10) _
                                                                         & ".bmp", FileMode.Open, FileAccess.Read), GaijiImage As Image = Image.FromStream(GaijiFile)
                             e.Graphics.DrawImage(GaijiImage, New RectangleF( _
-                                            CType(e.Bounds.X + 4, Single), CType(e.Bounds.Y, Single), _
-                                            CType(18, Single), CType(18, Single)))
+                                            e.Bounds.X + 4, e.Bounds.Y, 18, 18))
                         End Using
                     ElseIf ListBoxItaiji.ItemHeight = 21 Then
                         Using GaijiFile As FileStream = New FileStream(".\Gaiji\22\IMG" & strItaiji.Substring(5, 10) _
                                                                         & ".bmp", FileMode.Open, FileAccess.Read), GaijiImage As Image = Image.FromStream(GaijiFile)
                             e.Graphics.DrawImage(GaijiImage, New RectangleF( _
-                                            CType(e.Bounds.X + 5, Single), CType(e.Bounds.Y, Single), _
-                                            CType(20, Single), CType(20, Single)))
+                                            e.Bounds.X + 5, e.Bounds.Y, 20, 20))
                         End Using
                     Else
                         Using GaijiFile As FileStream = New FileStream(".\Gaiji\14\IMG" & strItaiji.Substring(5, 10) _
                                                                         & ".bmp", FileMode.Open, FileAccess.Read), GaijiImage As Image = Image.FromStream(GaijiFile)
                             e.Graphics.DrawImage(GaijiImage, New RectangleF( _
-                                            CType(e.Bounds.X + 3, Single), CType(e.Bounds.Y, Single), _
-                                            CType(14, Single), CType(14, Single)))
+                                            e.Bounds.X + 3, e.Bounds.Y, 14, 14))
                         End Using
                     End If
                 End If

@@ -19,8 +19,6 @@ Partial Public Class FormMain
         End Try
         Dim sizeF As SizeF
         Dim strSpacer As String
-        Dim nWordPos As Integer
-        Dim rectDraw As RectangleF
 
         e.DrawBackground()
 
@@ -33,7 +31,6 @@ Partial Public Class FormMain
                     New RectangleF(e.Bounds.X, e.Bounds.Y, _
                     e.Bounds.Width, e.Bounds.Height))
         Else
-            nWordPos = (e.Bounds.Width)
             ' The visible text has every <...> mark replaced by a spacer of one full-width and
             ' two half-width spaces, which leaves room for the mark image. For example,
             ' "子<一>曰" is drawn as "子", spacer, "曰", and the "一" image is placed at the
@@ -203,9 +200,7 @@ Partial Public Class FormMain
             Handles MenuItemPaste.Click
         If TextBoxMojiSearch.Focused Then
             Dim iData As IDataObject = Clipboard.GetDataObject
-            Dim strWord As String
             If iData.GetDataPresent(DataFormats.Text) Then
-                strWord = CStr(iData.GetData(DataFormats.Text))
                 TextBoxMojiSearch.SelectedText = CStr(iData.GetData(DataFormats.UnicodeText))
             End If
         End If

@@ -471,7 +471,7 @@ LabelErr: Return
         Me.KuzushijiViewResult.vsbar.Hide()
 
         Dim i As Integer
-        Dim hex() As Byte
+        Dim bytSJIS() As Byte
         Dim strCode As String
 
         Dim jis As Integer
@@ -496,25 +496,25 @@ LabelErr: Return
 
             Me.ListBoxKaisho.Items.Clear()
 
-            For i = 0 To CInt(Me.AxHistoricalCrX1.CandidateCount - 1)
+            For i = 0 To Me.AxHistoricalCrX1.CandidateCount - 1
 
-                ' hex(2) stays 0 and decodes to an extra character, which Substring(0, 1) drops.
-                ReDim hex(2)
+                ' bytSJIS(2) stays 0 and decodes to an extra character, which Substring(0, 1) drops.
+                ReDim bytSJIS(2)
 
                 jis = Integer.Parse(AxHistoricalCrX1.Code(i))
                 ' Splits the code into two bytes for code page 932. CByte rounds, so a low byte under
                 ' 128 rounds the quotient down; from 128 on, integer division drops the fraction,
                 ' e.g. 35999: low byte 159, 35999 \ 256 = 140.
-                hex(1) = jis Mod 256
-                If (hex(1) < 128) Then
-                    hex(0) = CByte(jis / 256)
+                bytSJIS(1) = jis Mod 256
+                If (bytSJIS(1) < 128) Then
+                    bytSJIS(0) = CByte(jis / 256)
                 Else
-                    hex(0) = CByte(jis \ 256)
+                    bytSJIS(0) = CByte(jis \ 256)
                 End If
 
                 Dim myEncoding As Encoding = Encoding.GetEncoding(932)
-                Dim strEUC As String = myEncoding.GetString(hex)
-                Me.ListBoxKaisho.Items.Add(strEUC.Substring(0, 1))
+                Dim strKanji As String = myEncoding.GetString(bytSJIS)
+                Me.ListBoxKaisho.Items.Add(strKanji.Substring(0, 1))
             Next
 
             Cursor.Current = System.Windows.Forms.Cursors.Default
@@ -527,18 +527,16 @@ LabelErr: Return
         End If
 
         For i = 0 To Me.KuzushijiViewResult.Count - 1
-            Dim strCodeHex As String
-            strCodeHex = Me.AxHistoricalCrX1.Code(i)
+            strCode = Me.AxHistoricalCrX1.Code(i)
 
-            Me.KuzushijiViewResult.KuzushijiList(i).KuzushijiCode = strCodeHex
-            strCode = GetDictionaryTitle(strCodeHex)
-            Me.KuzushijiViewResult.KuzushijiList(i).DictionaryText = strCode
+            Me.KuzushijiViewResult.KuzushijiList(i).KuzushijiCode = strCode
+            Me.KuzushijiViewResult.KuzushijiList(i).DictionaryText = GetDictionaryTitle(strCode)
 
             Dim strMotoji1 As String
             Dim strMotoji2 As String
             Dim strMotoji3 As String
             Dim strTooltip As String
-            GetMotojiYomiganaData(strCodeHex, strTooltip, strMotoji1, strMotoji2, strMotoji3)
+            GetMotojiYomiganaData(strCode, strTooltip, strMotoji1, strMotoji2, strMotoji3)
 
             Me.KuzushijiViewResult.KuzushijiList(i).Motoji1Text = strMotoji1
             Me.KuzushijiViewResult.KuzushijiList(i).Motoji2Text = strMotoji2
@@ -569,7 +567,7 @@ LabelErr: Return
                 End If
             End If
 
-            If CheckRegistListBox(strCodeHex) Then Me.KuzushijiViewResult.KuzushijiList(i).CheckMark = True Else Me.KuzushijiViewResult.KuzushijiList(i).CheckMark = False
+            If CheckRegistListBox(strCode) Then Me.KuzushijiViewResult.KuzushijiList(i).CheckMark = True Else Me.KuzushijiViewResult.KuzushijiList(i).CheckMark = False
 
             Dim strFile As String
 
@@ -616,23 +614,23 @@ ErrExit:
             ' ItemHeight 19 uses 18-pixel images, 21 uses 20-pixel images from the 22 folder, and
             ' any other height uses 14-pixel images.
             If m_Motoji.Substring(0, 5) = "<IMG " Then
-                If CInt(Me.LB_MotojiKouho.ItemHeight) = 19 Then
+                If Me.LB_MotojiKouho.ItemHeight = 19 Then
                     Using i As New System.IO.FileStream(".\Gaiji\18\IMG" & m_Motoji.Substring(5, 10) & ".bmp", FileMode.Open, FileAccess.Read), img As Image = Image.FromStream(i)
-                        e.Graphics.DrawImage(img, New RectangleF(CType(e.Bounds.X + 4, Single), e.Bounds.Y, 18, 18))
+                        e.Graphics.DrawImage(img, New RectangleF(e.Bounds.X + 4, e.Bounds.Y, 18, 18))
                     End Using
-                ElseIf CInt(Me.LB_MotojiKouho.ItemHeight) = 21 Then
+                ElseIf Me.LB_MotojiKouho.ItemHeight = 21 Then
                     Using i As New System.IO.FileStream(".\Gaiji\22\IMG" & m_Motoji.Substring(5, 10) & ".bmp", FileMode.Open, FileAccess.Read), img As Image = Image.FromStream(i)
-                        e.Graphics.DrawImage(img, New RectangleF(CType(e.Bounds.X + 5, Single), e.Bounds.Y, 20, 20))
+                        e.Graphics.DrawImage(img, New RectangleF(e.Bounds.X + 5, e.Bounds.Y, 20, 20))
                     End Using
                 Else
                     Using i As New System.IO.FileStream(".\Gaiji\14\IMG" & m_Motoji.Substring(5, 10) & ".bmp", FileMode.Open, FileAccess.Read), img As Image = Image.FromStream(i)
-                        e.Graphics.DrawImage(img, New RectangleF(CType(e.Bounds.X + 3, Single), e.Bounds.Y, 14, 14))
+                        e.Graphics.DrawImage(img, New RectangleF(e.Bounds.X + 3, e.Bounds.Y, 14, 14))
                     End Using
                 End If
             End If
         Else
             e.Graphics.DrawString(m_Motoji, e.Font, bs, _
-                                  New RectangleF(CType(e.Bounds.X + 2, Single), e.Bounds.Y, e.Bounds.Width, e.Bounds.Height))
+                                  New RectangleF(e.Bounds.X + 2, e.Bounds.Y, e.Bounds.Width, e.Bounds.Height))
         End If
         bs.Dispose()
 
@@ -720,7 +718,7 @@ ErrExit:
         objForm.ListBoxItaiji.ItemHeight = Me.m_FontSize + 5
 
         ' Tag records the window count at the moment this window opened.
-        objForm.Tag = CObj(g_ViewFormCount)
+        objForm.Tag = g_ViewFormCount
         objForm.Show()
         objForm.Activate()
 
@@ -765,7 +763,7 @@ errFormLoad:
         ' default list font.
         objForm.RuijiSearch(strSearchWord)
         Me.aryItaijiRuijiForm.Add(objForm)
-        objForm.Tag = CObj(g_ViewFormCount)
+        objForm.Tag = g_ViewFormCount
         objForm.Show()
         objForm.Activate()
         Me.DisposeItaijiRuijiForm()

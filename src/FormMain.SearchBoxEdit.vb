@@ -107,9 +107,7 @@ Partial Public Class FormMain
         ' Pasting happens only while the search box has focus.
         If TextBoxMojiSearch.Focused = True Then
             Dim objData As IDataObject = Clipboard.GetDataObject
-            Dim Str As String
             If objData.GetDataPresent(DataFormats.Text) = True Then
-                Str = CType(objData.GetData(DataFormats.Text), String)
                 TextBoxMojiSearch.SelectedText = CType(objData.GetData(DataFormats.UnicodeText), String)
             End If
         End If

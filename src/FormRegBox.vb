@@ -332,7 +332,7 @@ Public Class FormRegBox
             If Me.RegBoxView.Count >= 100 Then
                 formError = New FormMsgbox
                 formError.Text = "登録エラー"
-                formError.Label1.Text = "登録件数は" & CStr(100) & "件までです。"
+                formError.Label1.Text = "登録件数は" & 100 & "件までです。"
                 formError.mb_OK.Location = New System.Drawing.Point(184, 64)
                 formError.mb_Cancel.Visible = False
                 formError.ShowDialog()
@@ -588,7 +588,6 @@ Public Class FormRegBox
         Dim nSearchCount As Integer
         Dim strImageFile As String
         Dim nRowCount As Integer
-        Dim kuzushiji() As String
 
         ' Get the record counts
         strSQL = "SELECT Count(*) FROM UserDict"
@@ -667,8 +666,7 @@ Public Class FormRegBox
             ' folder, then the code and ".dat". For code 0123456789 that gives
             ' "012\0123456789.dat". A code shorter than 3 characters would throw here, but drops
             ' only accept 10 digits.
-            kuzushiji = New String() {g_strKuzushiBmpFile, strCode.Substring(0, 3), "\", strCode, ".dat"}
-            strImageFile = String.Concat(kuzushiji)
+            strImageFile = g_strKuzushiBmpFile & strCode.Substring(0, 3) & "\" & strCode & ".dat"
 
             Me.RegBoxView.RegBoxList(nCount).KuzushijiCtrl.KuzushijiImage = DecipherImage(strImageFile)
 
@@ -710,11 +708,8 @@ Public Class FormRegBox
         Dim strSQL As String
         Dim cmd As System.Data.OleDb.OleDbCommand
 
-        Dim strTemp As String
         Dim strCode As String
         Dim nCount As Integer
-
-        strTemp = DateTimePickerSettingDate.Text
 
         For nCount = 0 To RegBoxView.Count - 1
             strCode = RegBoxView.RegBoxList(nCount).KuzushijiCtrl.KuzushijiCode
@@ -802,10 +797,7 @@ Public Class FormRegBox
         Dim nCountMemo As Integer
         Dim splitList1 As ArrayList
         Dim splitList2 As ArrayList
-        Dim nIndexMemo As Integer
         Dim strCode As String
-        Dim strMemo1 As String
-        Dim strMemo2 As String
         Dim strLength As String
         Dim nLength As Integer
 
@@ -830,9 +822,8 @@ Public Class FormRegBox
         nPitch = 21
         nBase = 0
         page = False
-        nIndexMemo = m_nPrintPos
 
-        For nCount = nIndexMemo To Me.RegBoxView.Count - 1
+        For nCount = m_nPrintPos To Me.RegBoxView.Count - 1
 
 
             If Not (Me.RegBoxView.RegBoxList(nCount).SelectCheckBox = False) Then
@@ -848,8 +839,6 @@ Public Class FormRegBox
                     End If
                     GoTo MemoEnd
                 End If
-                strMemo1 = Me.RegBoxView.RegBoxList(nCount).Memo1Text
-                strMemo2 = Me.RegBoxView.RegBoxList(nCount).Memo2Text
 
                 strLength = Me.RegBoxView.RegBoxList(nCount).Memo1Text
                 nLength = nWidth - 20
