@@ -33,7 +33,7 @@ Public Class FormCountDown
     ' フォームを閉じる。
     '
     '---------------------------------------------------------------------------
-    Private Sub CounDownOK_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles CountDownOK.Click
+    Private Sub CountDownOK_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles CountDownOK.Click
         '----- フォームの非表示設定 ---------------------------------------------------
         If CB_ViewDialog.Checked Then
             ' The choice goes only into g_cd; this form does not persist it. With ControlBox off,

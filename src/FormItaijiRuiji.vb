@@ -105,7 +105,7 @@ Public Class FormItaijiRuiji
             Me.Size = m_formMainMenu.m_nowItaijiRuijiWindow
 
             Dim screen_size As System.Drawing.Size = Screen.PrimaryScreen.Bounds.Size
-            Dim screen_all_size As System.Drawing.Size
+            Dim window_size As System.Drawing.Size
 
             ' Cascades windows in steps of 0 to 7 by the number already open. With 10 windows, (10
             ' - 1) Mod 8 = 1, so this one sits 32 px right of and below the first.
@@ -114,12 +114,12 @@ Public Class FormItaijiRuiji
 
             init_location = m_formMainMenu.Location
             If init_location.X > 0 And init_location.Y > 0 Then
-                screen_all_size = Me.Size()
+                window_size = Me.Size()
 
                 ' Places the window beside the main form only when it fits on the primary screen,
                 ' keeping a 96 px margin. Otherwise the designer location stands.
-                If screen_size.Width - init_location.X - screen_all_size.Width - m_formMainMenu.AxHistoricalCrX1.Width - 96 > 0 _
-                And screen_size.Height - init_location.Y - screen_all_size.Height > 0 Then
+                If screen_size.Width - init_location.X - window_size.Width - m_formMainMenu.AxHistoricalCrX1.Width - 96 > 0 _
+                And screen_size.Height - init_location.Y - window_size.Height > 0 Then
                     Dim init_x As Integer
 
                     init_x = init_location.X + m_formMainMenu.AxHistoricalCrX1.Location.X + m_formMainMenu.AxHistoricalCrX1.Width + (i * 32) + 48

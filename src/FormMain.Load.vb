@@ -82,7 +82,7 @@ Partial Public Class FormMain
         ContextYoureiKensakuMenu.MenuItems.Add("-")
         ContextYoureiKensakuMenu.MenuItems.Add("切り取り", AddressOf YoureiKensakuMenuCut)
         ContextYoureiKensakuMenu.MenuItems.Add("コピー", AddressOf YoureiKensakuMenuCopy)
-        ContextYoureiKensakuMenu.MenuItems.Add("貼り付け", AddressOf YoureiMKensakuMenuPaste)
+        ContextYoureiKensakuMenu.MenuItems.Add("貼り付け", AddressOf YoureiKensakuMenuPaste)
         ContextYoureiKensakuMenu.MenuItems.Add("削除", AddressOf YoureiKensakuMenuDelete)
         ContextYoureiKensakuMenu.MenuItems.Add("-")
         ContextYoureiKensakuMenu.MenuItems.Add("全て選択", AddressOf YoureiKensakuMenuAllSelect)

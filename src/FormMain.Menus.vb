@@ -488,7 +488,7 @@ Partial Public Class FormMain
         msgbox.Text = "表示サイズ初期化確認"
         msgbox.Label1.Text = "ウインドウ表示サイズを標準サイズに戻します。よろしいですか？"
         msgbox.ShowDialog()
-        If g_dailog_button Then
+        If g_dialog_button Then
             Me.Size = m_sizeDefaultMainWindow
             m_nowItaijiRuijiWindow.Width = ItaijiRuijiWindow_W
             m_nowItaijiRuijiWindow.Height = ItaijiRuijiWindow_H

@@ -72,7 +72,7 @@ Partial Public Class FormMain
         fm.Label1.Text = APP_TITLE & " を終了します。よろしいですか？"
         fm.ShowDialog()
         ' Any answer other than the OK button keeps the form open.
-        If g_dailog_button = False Then e.Cancel = True
+        If g_dialog_button = False Then e.Cancel = True
     End Sub
 
     Protected Overrides Sub OnClosed(ByVal e As System.EventArgs)
@@ -424,27 +424,27 @@ LabelErr: Return
     Private Sub ListBoxMojiResult_MouseDown(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles ListBoxMojiResult.MouseDown
         If e.Button = MouseButtons.Right Then
 
-            Dim intX As Integer
-            Dim intY As Integer
+            Dim intSelectIdx As Integer
+            Dim intCharIdx As Integer
 
             ' A right click first selects the item under the pointer; off any item IndexFromPoint
             ' returns -1 and the current selection is used.
-            intX = Me.ListBoxMojiResult.IndexFromPoint(e.X, e.Y)
-            If intX > -1 Then Me.ListBoxMojiResult.SetSelected(intX, True)
+            intSelectIdx = Me.ListBoxMojiResult.IndexFromPoint(e.X, e.Y)
+            If intSelectIdx > -1 Then Me.ListBoxMojiResult.SetSelected(intSelectIdx, True)
 
-            intX = Me.ListBoxMojiResult.SelectedIndex
-            If intX < 0 Then Return
+            intSelectIdx = Me.ListBoxMojiResult.SelectedIndex
+            If intSelectIdx < 0 Then Return
 
             ' The menu is rebuilt on every right click: one entry per character of the reading, a
             ' separator, then an entry that shows them all.
             Me.ContextMenuYourei.MenuItems.Clear()
 
             Dim strSearchWord As String
-            strSearchWord = CType(aryRightClickSearch(intX), String)
+            strSearchWord = CType(aryRightClickSearch(intSelectIdx), String)
 
-            For intY = 0 To strSearchWord.Length - 1
+            For intCharIdx = 0 To strSearchWord.Length - 1
 
-                Me.ContextMenuYourei.MenuItems.Add(strSearchWord.Substring(intY, 1), _
+                Me.ContextMenuYourei.MenuItems.Add(strSearchWord.Substring(intCharIdx, 1), _
                                                    AddressOf YoureiMenuSingleSelect)
             Next
 

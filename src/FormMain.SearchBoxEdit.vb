@@ -102,7 +102,7 @@ Partial Public Class FormMain
     '   [編集]—[貼り付け{V}]
 
 
-    Private Sub YoureiMKensakuMenuPaste(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs)
+    Private Sub YoureiKensakuMenuPaste(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs)
 
         ' Pasting happens only while the search box has focus.
         If TextBoxMojiSearch.Focused = True Then
@@ -184,7 +184,7 @@ Partial Public Class FormMain
         End If
     End Sub
     Public Sub RedrawAllWindows()
-        Dim pUwnd As FormItaijiRuiji
+        Dim formGyouSho As FormItaijiRuiji
 
         ' The wait cursor is shown while the item windows and this form are redrawn.
         Cursor.Current = Cursors.WaitCursor
@@ -193,8 +193,8 @@ Partial Public Class FormMain
         ' The item windows are redrawn first, from the last to the first, and the main form's own
         ' view follows.
         For i = aryItaijiRuijiForm.Count - 1 To 0 Step -1
-            pUwnd = CType(aryItaijiRuijiForm(i), FormItaijiRuiji)
-            pUwnd.redrawallcontrols()
+            formGyouSho = CType(aryItaijiRuijiForm(i), FormItaijiRuiji)
+            formGyouSho.redrawallcontrols()
         Next
 
         redrawallcontrols()
@@ -203,16 +203,16 @@ Partial Public Class FormMain
 
     End Sub
     Public Sub redrawallcontrols()
-        Dim lpq As Integer
+        Dim i As Integer
 
-        For lpq = 0 To KuzushijiViewResult.KuzushijiList.GetUpperBound(0) - 1
+        For i = 0 To KuzushijiViewResult.KuzushijiList.GetUpperBound(0) - 1
             ' A registered character gets a check mark, and every other one has its mark cleared.
-            If CheckRegistListBox(KuzushijiViewResult.KuzushijiList(lpq).m_strKuzushijiCode) = True Then
-                KuzushijiViewResult.KuzushijiList(lpq).CheckMark = True
+            If CheckRegistListBox(KuzushijiViewResult.KuzushijiList(i).m_strKuzushijiCode) = True Then
+                KuzushijiViewResult.KuzushijiList(i).CheckMark = True
             Else
-                KuzushijiViewResult.KuzushijiList(lpq).CheckMark = False
+                KuzushijiViewResult.KuzushijiList(i).CheckMark = False
             End If
-        Next lpq
+        Next i
 
         ' The view is redrawn only after all marks are set, so it shows the whole updated state at
         ' once.

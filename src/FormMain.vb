@@ -190,7 +190,7 @@ Partial Public Class FormMain
     Private m_imgIchire_L As Image
     Private m_bNoImage As Boolean   '画像なしの場合に一時的に画像を消す
     Private aryRightClickSearch As ArrayList '右クリックで選択した文字列を書き込む
-    Private aryHistorySearch As ArrayList '直前３件の文字列を保存する
+    Private aryHistorySearch As ArrayList '直前２０件の文字列を保存する
 
     Private m_formRegBox As FormRegBox
     Private m_formEnvironment As FormEnvironment

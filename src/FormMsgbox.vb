@@ -20,7 +20,7 @@ Public Class FormMsgbox
 	Private Sub mb_OK_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mb_OK.Click
 		bOK = True
 		' Under Mono the dialog closes (and Closing runs) before this handler, so the flag is set here too.
-		g_dailog_button = True
+		g_dialog_button = True
 	End Sub
 
 	Private Sub mb_CANCEL_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mb_Cancel.Click
@@ -30,6 +30,6 @@ Public Class FormMsgbox
 	Private Sub FormMsgbox_Closing(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles MyBase.Closing
 		' On .NET the buttons close the dialog after their Click handlers run, so the shared flag gets
 		' the latest choice; under Mono it closes first and mb_OK_Click sets the flag.
-		g_dailog_button = bOK
+		g_dialog_button = bOK
 	End Sub
 End Class

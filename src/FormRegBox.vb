@@ -435,8 +435,8 @@ Public Class FormRegBox
             msgForm.ShowDialog()
 
 
-            ' Deletion runs only when g_dailog_button is True after the confirmation closes.
-            If g_dailog_button Then
+            ' Deletion runs only when g_dialog_button is True after the confirmation closes.
+            If g_dialog_button Then
                 ' 一致するデータが存在すれば削除
                 sqlDelete = "DELETE FROM UserDict WHERE Code=?"
                 cmd = New System.Data.OleDb.OleDbCommand(sqlDelete, g_oleCnUserDict)
@@ -502,7 +502,7 @@ Public Class FormRegBox
                 msgForm.Label1.Text = "チェックマークのついた画像がリストボックスから削除されます。よろしいですか？"
 
                 msgForm.ShowDialog()
-                If g_dailog_button Then
+                If g_dialog_button Then
 
                     ' 一致するデータが存在すれば削除
                     For pCount = 0 To Me.RegBoxView.Count - 1
@@ -555,7 +555,7 @@ Public Class FormRegBox
         msgForm.Label1.Text = "登録したデータを全て削除しますか？"
 
         msgForm.ShowDialog()
-        If g_dailog_button Then
+        If g_dialog_button Then
             sqlDelete = "DELETE FROM UserDict"
             cmd = New System.Data.OleDb.OleDbCommand(sqlDelete, g_oleCnUserDict)
             cmd.ExecuteNonQuery()
@@ -770,7 +770,7 @@ Public Class FormRegBox
             formError.Text = "印刷確認"
             formError.Label1.Text = "チェックマークのついた画像が印刷されます。よろしいですか？"
             formError.ShowDialog()
-            If g_dailog_button Then
+            If g_dialog_button Then
                 ' Fresh PrinterSettings are created on every print, so earlier printer choices are
                 ' not carried over.
                 PrintDialog.PrinterSettings = New System.Drawing.Printing.PrinterSettings
@@ -798,11 +798,11 @@ Public Class FormRegBox
         Dim splitList1 As ArrayList
         Dim splitList2 As ArrayList
         Dim strCode As String
-        Dim strLength As String
+        Dim strMemo As String
         Dim nLength As Integer
 
         Dim strTitle As String
-        Dim strSusuuji As String
+        Dim strNumber As String
         Dim strBuntate As String
 
         Dim nWidth As Integer
@@ -812,7 +812,7 @@ Public Class FormRegBox
         Dim nTop As Integer
         Dim nPitch As Integer
         Dim nBase As Integer
-        Dim nSplitHensu As Integer
+        Dim nSkippedRow As Integer
 
         nWidth = e.MarginBounds.Right - e.MarginBounds.Left
         nHeadTop = e.MarginBounds.Top
@@ -840,34 +840,34 @@ Public Class FormRegBox
                     GoTo MemoEnd
                 End If
 
-                strLength = Me.RegBoxView.RegBoxList(nCount).Memo1Text
+                strMemo = Me.RegBoxView.RegBoxList(nCount).Memo1Text
                 nLength = nWidth - 20
-                strLength = strLength.Replace(vbCrLf, vbLf)
+                strMemo = strMemo.Replace(vbCrLf, vbLf)
 
-                If strLength <> "" Then
+                If strMemo <> "" Then
                     ' Splits the memo into printable lines at each line feed (CRLF was turned into
                     ' LF above) and whenever the text so far is wider than nLength. A Substring
                     ' past the end of the text throws and leaves the loop through the Catch.
                     While True
                         Try
-                            If strLength.Substring(nCountMemo, 1) = vbLf Then
-                                splitList1.Add(strLength.Substring(0, nCountMemo))
-                                strLength = strLength.Substring(nCountMemo + 1)
+                            If strMemo.Substring(nCountMemo, 1) = vbLf Then
+                                splitList1.Add(strMemo.Substring(0, nCountMemo))
+                                strMemo = strMemo.Substring(nCountMemo + 1)
                                 nCountMemo = 0
                             End If
 
                             ' Measured with the same font and size the lines are drawn with below,
                             ' so change both together.
-                            If e.Graphics.MeasureString(strLength.Substring(0, nCountMemo), New Font("ＭＳ Ｐゴシック", 11)).Width > nLength Then
-                                splitList1.Add(strLength.Substring(0, nCountMemo))
-                                strLength = strLength.Substring(nCountMemo)
+                            If e.Graphics.MeasureString(strMemo.Substring(0, nCountMemo), New Font("ＭＳ Ｐゴシック", 11)).Width > nLength Then
+                                splitList1.Add(strMemo.Substring(0, nCountMemo))
+                                strMemo = strMemo.Substring(nCountMemo)
                                 nCountMemo = 0
                             End If
-                            If nCountMemo >= strLength.Length - 1 Then
-                                splitList1.Add(strLength)
+                            If nCountMemo >= strMemo.Length - 1 Then
+                                splitList1.Add(strMemo)
                                 Exit While
                             End If
-                            If strLength = "" Then
+                            If strMemo = "" Then
                                 Exit While
                             End If
                             nCountMemo += 1
@@ -886,30 +886,30 @@ Public Class FormRegBox
                 End If
 
 
-                strLength = Me.RegBoxView.RegBoxList(nCount).Memo2Text
+                strMemo = Me.RegBoxView.RegBoxList(nCount).Memo2Text
                 nLength = nWidth - 20
 
-                strLength = strLength.Replace(vbCrLf, vbLf)
+                strMemo = strMemo.Replace(vbCrLf, vbLf)
                 nCountMemo = 0
-                If strLength <> "" Then
+                If strMemo <> "" Then
                     While True
                         Try
-                            If strLength.Substring(nCountMemo, 1) = vbLf Then
-                                splitList2.Add(strLength.Substring(0, nCountMemo))
-                                strLength = strLength.Substring(nCountMemo + 1)
+                            If strMemo.Substring(nCountMemo, 1) = vbLf Then
+                                splitList2.Add(strMemo.Substring(0, nCountMemo))
+                                strMemo = strMemo.Substring(nCountMemo + 1)
                                 nCountMemo = 0
                             End If
 
-                            If e.Graphics.MeasureString(strLength.Substring(0, nCountMemo), New Font("ＭＳ Ｐゴシック", 11)).Width > nLength Then
-                                splitList2.Add(strLength.Substring(0, nCountMemo))
-                                strLength = strLength.Substring(nCountMemo)
+                            If e.Graphics.MeasureString(strMemo.Substring(0, nCountMemo), New Font("ＭＳ Ｐゴシック", 11)).Width > nLength Then
+                                splitList2.Add(strMemo.Substring(0, nCountMemo))
+                                strMemo = strMemo.Substring(nCountMemo)
                                 nCountMemo = 0
                             End If
-                            If nCountMemo >= strLength.Length - 1 Then
-                                splitList2.Add(strLength)
+                            If nCountMemo >= strMemo.Length - 1 Then
+                                splitList2.Add(strMemo)
                                 Exit While
                             End If
-                            If strLength = "" Then
+                            If strMemo = "" Then
                                 Exit While
                             End If
                             nCountMemo += 1
@@ -951,24 +951,24 @@ MemoEnd:
                 e.Graphics.DrawRectangle(New Pen(Color.Black), New Rectangle(nLeft + 15, (nPitch * nBase) + nTop + 27, 66, 66))
                 e.Graphics.DrawImage(Me.RegBoxView.RegBoxList(nCount).KuzushijiCtrl.KuzushijiImage, nLeft + 16, (nPitch * nBase) + nTop + 28, 64, 64)
                 strCode = Me.RegBoxView.RegBoxList(nCount).KuzushijiCtrl.KuzushijiCode
-                GetPrintDictionary(strCode, strTitle, strBuntate, strSusuuji)
+                GetPrintDictionary(strCode, strTitle, strBuntate, strNumber)
                 e.Graphics.DrawString("【設定年月日】　" & Me.RegBoxView.RegBoxList(nCount).RegDateText, New Font("ＭＳ ゴシック", 11), Brushes.Black, nLeft + 4, (nPitch * (nBase + 5)) + nTop, New StringFormat)
                 e.Graphics.DrawString("【　辞　書　】　" & strTitle, New Font("ＭＳ ゴシック", 11), Brushes.Black, nLeft + 4, (nPitch * (nBase + 6)) + nTop, New StringFormat)
-                ' Entries whose dictionary title is "用例辞典" print no 部立て line. nSplitHensu moves
+                ' Entries whose dictionary title is "用例辞典" print no 部立て line. nSkippedRow moves
                 ' the later lines up one row, so the block takes 9 rows instead of 10.
                 If strTitle <> "用例辞典" Then
                     e.Graphics.DrawString("【　部立て　】　" & strBuntate, New Font("ＭＳ ゴシック", 11), Brushes.Black, nLeft + 4, (nPitch * (nBase + 7)) + nTop, New StringFormat)
-                    nSplitHensu = 0
+                    nSkippedRow = 0
                 Else
-                    nSplitHensu = 1
+                    nSkippedRow = 1
 
                 End If
 
-                e.Graphics.DrawString("【 辞書番号 】　" & strSusuuji, New Font("ＭＳ ゴシック", 11), Brushes.Black, nLeft + 4, (nPitch * (nBase + 8 - nSplitHensu)) + nTop, New StringFormat)
-                e.Graphics.DrawString("【 もと字体 】　" & Me.RegBoxView.RegBoxList(nCount).KuzushijiCtrl.Motoji1Text & " " & Me.RegBoxView.RegBoxList(nCount).KuzushijiCtrl.Motoji2Text & " " & Me.RegBoxView.RegBoxList(nCount).KuzushijiCtrl.Motoji3Text, New Font("ＭＳ ゴシック", 11), Brushes.Black, nLeft + 4, (nPitch * (nBase + 9 - nSplitHensu)) + nTop, New StringFormat)
+                e.Graphics.DrawString("【 辞書番号 】　" & strNumber, New Font("ＭＳ ゴシック", 11), Brushes.Black, nLeft + 4, (nPitch * (nBase + 8 - nSkippedRow)) + nTop, New StringFormat)
+                e.Graphics.DrawString("【 もと字体 】　" & Me.RegBoxView.RegBoxList(nCount).KuzushijiCtrl.Motoji1Text & " " & Me.RegBoxView.RegBoxList(nCount).KuzushijiCtrl.Motoji2Text & " " & Me.RegBoxView.RegBoxList(nCount).KuzushijiCtrl.Motoji3Text, New Font("ＭＳ ゴシック", 11), Brushes.Black, nLeft + 4, (nPitch * (nBase + 9 - nSkippedRow)) + nTop, New StringFormat)
                 ' The image label and its 66-unit box, starting 27 below it, sit within rows 0 to
                 ' 4 (5 × 21 = 105 > 27 + 66), which is why text starts at row 5.
-                nBase += (10 - nSplitHensu)
+                nBase += (10 - nSkippedRow)
 
                 If Me.RegBoxView.RegBoxList(nCount).Memo1Text <> "" Then
                     e.Graphics.DrawString("【　メモ１　】", New Font("ＭＳ ゴシック", 11), Brushes.Black, nLeft + 4, (nPitch * nBase) + nTop, New StringFormat)

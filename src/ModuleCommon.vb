@@ -39,7 +39,7 @@ Public Module ModuleCommon
     Public g_ViewOrder(30, 100) As Boolean
 
     'FormMsgbox で押されたボタン (True: OK)
-    Public g_dailog_button As Boolean
+    Public g_dialog_button As Boolean
 
     'ディスク認証
     Public g_result As Integer

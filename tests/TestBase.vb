@@ -84,7 +84,7 @@ Public MustInherit Class TestBase
         ' 用例検索欄のコンテキストメニュー (Load が作る)
         Dim menu As ContextMenu = Member(Main, "ContextYoureiKensakuMenu")
         For Each strItem As String In New String() {"元に戻す,YoureiKensakuMenuUndo", "-", "切り取り,YoureiKensakuMenuCut", _
-                "コピー,YoureiKensakuMenuCopy", "貼り付け,YoureiMKensakuMenuPaste", "削除,YoureiKensakuMenuDelete", "-", _
+                "コピー,YoureiKensakuMenuCopy", "貼り付け,YoureiKensakuMenuPaste", "削除,YoureiKensakuMenuDelete", "-", _
                 "全て選択,YoureiKensakuMenuAllSelect"}
             Dim part() As String = strItem.Split(","c)
             If part.Length = 1 Then
