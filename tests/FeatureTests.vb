@@ -1,14 +1,14 @@
-' ../shared/PLAN.md の各ジョブに一つずつのテスト。プログラムのハンドラを、プログラムがつなぐとおりに呼ぶ。
+' 機能ごとに一つずつのテスト。プログラムのハンドラを、プログラムがつなぐとおりに呼ぶ。
 Imports System.Data.OleDb
 Imports KuzushijiComponent
 Imports Microsoft.Win32
 
-Public Class JobTests
+Public Class FeatureTests
     Inherits TestBase
 
-    ' 1. 起動: 正しいシリアル番号は無いので、メッセージを出してコード 1 で終わる
+    ' 起動: 正しいシリアル番号は無いので、メッセージを出してコード 1 で終わる
     <Test>
-    Public Sub Job01_StartEndsAtSerialCheck()
+    Public Sub StartEndsAtSerialCheck()
         Dim info As New ProcessStartInfo("mono", """" & GetType(StartHost).Assembly.Location & """")
         info.UseShellExecute = False
         info.RedirectStandardOutput = True
@@ -20,18 +20,18 @@ Public Class JobTests
         Assert.That(p.ExitCode, [Is].EqualTo(1))
     End Sub
 
-    ' 2. 用例検索: 先頭がその字の読みが先、あとは字が初めて現れる位置の順に一度ずつ。空にすると一覧も空
+    ' 用例検索: 先頭がその字の読みが先、あとは字が初めて現れる位置の順に一度ずつ。空にすると一覧も空
     <Test>
-    Public Sub Job02_YoureiSearchAsYouType()
+    Public Sub YoureiSearchAsYouType()
         Ctl(Main, "TextBoxMojiSearch").Text = "か"
         Assert.That(Items(Ctl(Main, "ListBoxMojiResult")), [Is].EqualTo({"彼", "上<一レ>下", "片仮名", "加<レ>之", "如何", "書<二>歌<一>"}))
         Ctl(Main, "TextBoxMojiSearch").Text = ""
         Assert.That(Items(Ctl(Main, "ListBoxMojiResult")), [Is].Empty)
     End Sub
 
-    ' 3. くずし字・異体字検索: 検索ボタンで結果ウインドウ、未知の字はメッセージ
+    ' くずし字・異体字検索: 検索ボタンで結果ウインドウ、未知の字はメッセージ
     <Test>
-    Public Sub Job03_KuzushijiAndVariantSearch()
+    Public Sub KuzushijiAndVariantSearch()
         Call New OleDbCommand("INSERT INTO UserDict VALUES('0010600002','2026/12/01','','')", g_oleCnUserDict).ExecuteNonQuery()
         Ctl(Main, "TextBoxMojiSearch").Text = "か"
         Run(Main, "ButtonMojiSearch_Click", Nothing, EventArgs.Empty)
@@ -63,9 +63,9 @@ Public Class JobTests
         Assert.That(CType(ResultWindows(1), Form).Location, [Is].EqualTo(New Point(-20 + pad.Left + pad.Width + 32 + 48, 120 + 32)))
     End Sub
 
-    ' 4. 用例一覧から: ダブルクリックで読みの一字ごとにウインドウ、右クリックで一字ずつとすべて表示
+    ' 用例一覧から: ダブルクリックで読みの一字ごとにウインドウ、右クリックで一字ずつとすべて表示
     <Test>
-    Public Sub Job04_YoureiOpensEachCharacterOfReading()
+    Public Sub YoureiOpensEachCharacterOfReading()
         Ctl(Main, "TextBoxMojiSearch").Text = "か"
         Dim list As ListBox = Ctl(Main, "ListBoxMojiResult")
         list.SelectedIndex = 0
@@ -86,9 +86,9 @@ Public Class JobTests
         Assert.That(ResultWindows.Count, [Is].EqualTo(5))
     End Sub
 
-    ' 5. 類似文字検索: 画像のダブルクリック、並び順の切り替え、入れ子の検索と戻す
+    ' 類似文字検索: 画像のダブルクリック、並び順の切り替え、入れ子の検索と戻す
     <Test>
-    Public Sub Job05_SimilarCharacterSearch()
+    Public Sub SimilarCharacterSearch()
         Main.ShowItaijiForm("か")
         Dim w As Form = ResultWindows(0)
         Dim view As KuzushijiView = Ctl(w, "KuzushijiViewRuiji")
@@ -111,9 +111,9 @@ Public Class JobTests
         Assert.That(g_Kuzushi_Count, [Is].EqualTo(4))
     End Sub
 
-    ' 6. 手書き検索: 認識で結果ともと字体候補、モードボタンで漢字一覧、検索数で候補の数
+    ' 手書き検索: 認識で結果ともと字体候補、モードボタンで漢字一覧、検索数で候補の数
     <Test>
-    Public Sub Job06_HandwritingSearch()
+    Public Sub HandwritingSearch()
         Environment.SetEnvironmentVariable("HISTORICALCRX_CANDIDATES", Path.Combine(SampleInstall.DataFolder, "candidates.txt"))
         Dim pad As Control = Member(Main, "AxHistoricalCrX1")
         Dim view As KuzushijiView = Member(Main, "KuzushijiViewResult")
@@ -137,9 +137,9 @@ Public Class JobTests
         Assert.That(Titles(), [Is].EqualTo({"安 - くずし字検索結果"}))
     End Sub
 
-    ' 7. リストボックス: 登録 (メニューとコンテキストメニュー)、削除、全て削除、表示
+    ' リストボックス: 登録 (メニューとコンテキストメニュー)、削除、全て削除、表示
     <Test>
-    Public Sub Job07_PersonalList()
+    Public Sub PersonalList()
         Main.ShowItaijiForm("か")
         Dim w As Form = ResultWindows(0)
         Dim view As KuzushijiView = Ctl(w, "KuzushijiViewRuiji")
@@ -165,9 +165,9 @@ Public Class JobTests
         Assert.That(view.KuzushijiList(1).CheckMark, [Is].False)
     End Sub
 
-    ' 8. 印刷: チェックした項目を、確認・印刷ダイアログの後に印刷する
+    ' 印刷: チェックした項目を、確認・印刷ダイアログの後に印刷する
     <Test>
-    Public Sub Job08_PrintCheckedEntries()
+    Public Sub PrintCheckedEntries()
         Dim pages As Integer = PrintPages({"0010500001", "0030300001"}, 1)
         Assert.That(Dialogs.Seen(0), [Is].EqualTo("印刷確認:チェックマークのついた画像が印刷されます。よろしいですか？"))
         Assert.That(pages, [Is].EqualTo(1))
@@ -185,9 +185,9 @@ Public Class JobTests
         Assert.That(PrintChecked(), [Is].EqualTo(1))
     End Sub
 
-    ' 9. 履歴: 新しい順、クリックで再検索、履歴のクリア
+    ' 履歴: 新しい順、クリックで再検索、履歴のクリア
     <Test>
-    Public Sub Job09_HistoryMenu()
+    Public Sub HistoryMenu()
         Main.ShowItaijiForm("か")
         Main.ShowItaijiForm("あ")
         Main.ShowRuijiForm("0010500001")
@@ -203,9 +203,9 @@ Public Class JobTests
         Assert.That(MenuTexts(menu), [Is].EqualTo({"-", "履歴のクリア"}))
     End Sub
 
-    ' 10. ウインドウメニュー: 開いているウインドウの一覧、クリックで前へ、全て閉じる
+    ' ウインドウメニュー: 開いているウインドウの一覧、クリックで前へ、全て閉じる
     <Test>
-    Public Sub Job10_WindowMenu()
+    Public Sub WindowMenu()
         Main.ShowItaijiForm("か")
         Main.ShowItaijiForm("あ")
         Dim menu As MenuItem = Member(Main, "MenuItemWindow")
@@ -222,9 +222,9 @@ Public Class JobTests
         Assert.That(g_ViewFormCount, [Is].EqualTo(0))
     End Sub
 
-    ' 11. 設定: 環境設定、表示サイズ初期化、文字の大きさ
+    ' 設定: 環境設定、表示サイズ初期化、文字の大きさ
     <Test>
-    Public Sub Job11_Settings()
+    Public Sub Settings()
         Dialogs.Before = Sub(f As Form) CType(f.Controls.Find("CheckBoxNoSave", True)(0), CheckBox).Checked = True
         CType(Member(Main, "MenuItemEnvironment"), MenuItem).PerformClick()
         Assert.That(g_regCurrentUser.GetValue("Env_NoSave"), [Is].EqualTo(1))
@@ -245,9 +245,9 @@ Public Class JobTests
         Assert.That(CType(Member(Main, "MenuItemFontSize_S"), MenuItem).Checked, [Is].False)
     End Sub
 
-    ' 12. 編集: 検索欄のコンテキストメニューと編集メニュー (元に戻す、切り取り、コピー、貼り付け、削除、全て選択、クリア)
+    ' 編集: 検索欄のコンテキストメニューと編集メニュー (元に戻す、切り取り、コピー、貼り付け、削除、全て選択、クリア)
     <Test>
-    Public Sub Job12_EditSearchBox()
+    Public Sub EditSearchBox()
         Dim box As TextBox = Ctl(Main, "TextBoxMojiSearch")
         Dim menu As ContextMenu = Member(Main, "ContextYoureiKensakuMenu")
         ' 貼り付けなどは検索欄にフォーカスがあるときだけ働くので、検索欄を表示したウインドウに載せる
@@ -291,9 +291,9 @@ Public Class JobTests
         Assert.That(box.Text, [Is].Empty)
     End Sub
 
-    ' 13. ヘルプ: 使い方 (一つだけ)、バージョン情報、ディスク認証について、著作権について
+    ' ヘルプ: 使い方 (一つだけ)、バージョン情報、ディスク認証について、著作権について
     <Test>
-    Public Sub Job13_HelpMenu()
+    Public Sub HelpMenu()
         CType(Member(Main, "MenuItemUsage"), MenuItem).PerformClick()
         CType(Member(Main, "MenuItemUsage"), MenuItem).PerformClick()
         Dim usage As Form = Member(Main, "m_formViewUsage")
@@ -312,9 +312,9 @@ Public Class JobTests
         Assert.That(g_regCurrentUser.GetValue("cd"), [Is].EqualTo(0))
     End Sub
 
-    ' 14. 終了: 終了確認でキャンセルなら残り、OK なら閉じてウインドウの状態と履歴を保存する
+    ' 終了: 終了確認でキャンセルなら残り、OK なら閉じてウインドウの状態と履歴を保存する
     <Test>
-    Public Sub Job14_ExitSavesState()
+    Public Sub ExitSavesState()
         Dim hWnd As IntPtr = Main.Handle
         Main.ShowItaijiForm("か")
         Dialogs.Answers.Enqueue(False)
